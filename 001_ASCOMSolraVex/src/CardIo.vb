@@ -37,6 +37,7 @@ Public Class CardIo
 		stSeletek_PlatyPlus_RollOffRoof = 8
 		stMiveViaUSBCard_21_RollOffRoof = 9
 		stAudurino_RollOffRoof = 10
+		stDomeCardError = -1
 	End Enum
 
 	Public Enum TInpRole As Byte
@@ -74,6 +75,11 @@ Public Class CardIo
 		ScopeSync = 16
 		WindSync = 17
 		WeatherProtect = 18
+	End Enum
+
+	''' <summary>Hardware state as Config tests it: sldStop is the dome standing still.</summary>
+	Public Enum THwStatus As Integer
+		sldStop = TAction.DomeDoNothing
 	End Enum
 
 	Public Enum TAction As Integer

@@ -11,7 +11,7 @@ Partial Public Class Config
     ''' defaults, weather interval edits and site info reads, and cleared only by the Save Settings
     ''' button.
     ''' </summary>
-    Dim zn_DefUpdated As Boolean = False
+    Public zn_DefUpdated As Boolean = False
     Dim st_emergency_exit As Boolean = False
 
     ''' <summary>

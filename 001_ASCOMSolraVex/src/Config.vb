@@ -95,9 +95,11 @@ Partial Public Class Config
     Private Sub Config_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' This flag skips every step below: no limits are passed, no save prompt appears and no
-        ' positions are stored. It is reset first, so the next close runs the full sequence.
+        ' positions are stored. It is reset first, so the next close runs the full sequence, and
+        ' the window is released so that Config can be opened again.
         If st_emergency_exit = True Then
             st_emergency_exit = False
+            myDome.ConfigForm = Nothing
             Exit Sub
         End If
 

@@ -133,7 +133,7 @@ Partial Module Dome_TopLevel_Command
 
         ' Cable-powered shutters and a dome already at home skip the move. Otherwise the dome goes
         ' to Def_DomeHomePosition - 2, then to encoder value 0.
-        If Not My.Settings.Def_Shutter_Powered_By_Cable And Not (myDome.card.Input_Role_Status(CardIo.TInpRole.AtHome) = CheckState.Checked) Then
+        If Not My.Settings.Def_Shutter_Powered_By_Cable And Not (myDome.card.Inp(CardIo.TInpRole.AtHome) = CheckState.Checked) Then
             myDome.DomeAction = CardIo.TAction.Dome_GoToAzPosition
             myDome_GoTo_Top(My.Settings.Def_DomeHomePosition - 2)
             myDome.DomeAction = CardIo.TAction.Dome_GoToEncoderValue

@@ -65,7 +65,7 @@ Partial Module Dome_TopLevel_Command
         myScriptProcesor.ScriptLoad(ScriptName, myScriptProcesor)
         ' Relay_Set_State asks for a PRE and a POST script on every switch. A name with no loaded
         ' script falls through here, running and logging nothing.
-        If myScriptProcesor.ScriptLoaded(ScriptName) Then
+        If myScriptProcesor.ScriptExists(ScriptName) Then
 
             myDome.log.AddToLog(CardIo.TAction.Script_Execution, myDome.DomeAzCounter, ScriptName & " - Start")
 

@@ -35,75 +35,7 @@ Partial Module Dome_TopLevel_Command
     End Enum
 
 
-    Public Enum FormNameId As Byte
-        MiveViaMain
-        MiveViaConfig
-        QuickSetup
-    End Enum
-
-    Public Enum Relays
-        Unknown_Relay
-        SCOPE
-        CCD
-        LIGHT
-        FAN
-        REL_1
-        REL_2
-        REL_3
-        REL_4
-        REL_SHUTTER_1_OPEN
-        REL_SHUTTER_1_CLOSE
-        REL_SHUTTER_2_OPEN
-        REL_SHUTTER_2_CLOSE
-        DOME_CW
-        DOME_CCW
-    End Enum
-
-    Public Structure Planet_Struct
-        Dim Name As String
-        Dim Number As ASCOM.Astrometry.Body
-        Dim Type As ASCOM.Astrometry.ObjectType
-        Dim EventType As ASCOM.Astrometry.EventType
-        Dim Alt As Double
-        Dim Az As Double
-        Dim Ra As Double
-        Dim Dec As Double
-        Dim Rise_Time As Double
-        Dim Set_Time As Double
-    End Structure
-
 #Region "Drive Dome Special Features"
-
-    ''' <summary>
-    ''' Unset Date values hold their zero default, so each check passes its first Check_Timer call
-    ''' right away. The session clock counts from Timer_Session_Start, so that value should be set
-    ''' when a session begins.
-    ''' </summary>
-    Public Timer_Cloud_Sensor, _
-	  Timer_Rain_Sensor, _
-	  Timer_Free_Input, _
-	  Timer_No_Power, _
-	  Timer_Low_Dome_Battery, _
-	  Timer_Low_Shutter_Battery, _
-	  Timer_Bad_Weather, _
-	  Timer_Lost_USB_Connection, _
-      Timer_Lost_Internet_Connection, _
-      Timer_Session_Start As Date
-
-    ''' <summary>
-    ''' Each counter holds the number of consecutive bad readings for its check and starts at 0.
-    ''' </summary>
-    Public Counter_Cloud_Sensor, _
-         Counter_Rain_Sensor, _
-         Counter_Free_Input, _
-         Counter_No_Power, _
-         Counter_Low_Dome_Battery, _
-         Counter_Low_Shutter_Battery, _
-         Counter_Bad_Weather, _
-         Counter_Lost_USB_Connection, _
-         Counter_Lost_Internet_Connection, _
-         Counter_Session_To_Long, _
-         Counter_On_Time As Integer
 
     ''' <summary>
     ''' Runs one check per call and returns nothing. A trigger only writes the error into

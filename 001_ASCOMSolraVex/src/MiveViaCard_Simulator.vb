@@ -1,6 +1,7 @@
 Imports System.Collections
 Imports ASCOM.SolraVex.CardIo
 Imports System.Windows.Forms
+Imports PowerStatus = ASCOM.SolraVex.CardIo.PowerStatus
 
 Public Class MiveViaCard_Simulator
 
@@ -203,7 +204,7 @@ Public Class MiveViaCard_Simulator
         Return CardCounts
     End Function
 
-    Default Private ReadOnly Property GetInput(ByVal i As TInpRole) As CheckState
+    Private ReadOnly Property GetInput(ByVal i As TInpRole) As CheckState
         Get
             ' The channel number is first mapped through InpRole, and the channel property for
             ' that role is returned. A role with no matching case returns the default,

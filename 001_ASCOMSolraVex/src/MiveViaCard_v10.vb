@@ -225,7 +225,7 @@ L2:
     ''' table. If InpRole(AtHome) held Shutter_1_Open, the AtHome entry would decode bit 14 through
     ''' Inp4. A role matching no Case yields Unchecked.
     ''' </summary>
-    Default Private ReadOnly Property GetInput(ByVal i As CardIo.TInpRole) As CheckState
+    Private ReadOnly Property GetInput(ByVal i As CardIo.TInpRole) As CheckState
         Get
             Select Case InpRole(i)
                 Case CardIo.TInpRole.AzCounter

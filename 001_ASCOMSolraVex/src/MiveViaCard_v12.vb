@@ -159,7 +159,7 @@ L2:
 
     End Function
     '''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Private Default ReadOnly Property GetInput(ByVal i As CardIo.TInpRole) As CheckState
+    Private ReadOnly Property GetInput(ByVal i As CardIo.TInpRole) As CheckState
         Get
             ' The role table from settings chooses which hardware input serves role i. A role
             ' value matching no case leaves the result at its default of 0, which is

@@ -293,7 +293,7 @@ Public Class MiveViaCard_v201
         End If
     End Sub
 
-    Private Default ReadOnly Property GetInput(ByVal i As TInpRole) As CheckState
+    Private ReadOnly Property GetInput(ByVal i As TInpRole) As CheckState
         Get
             ' Input lookup goes through the role table: the role configured for slot i picks
             ' which card bit answers. Changing InpRole(i) therefore moves slot i to another

@@ -497,12 +497,12 @@ Partial Public Class MiveViaMain
             Exit Sub
         End If
 
-        Sensor1.CheckState = myDome.card.Input(CardIo.TInpRole.AzCounter)
-        Sensor3.CheckState = myDome.card.Input(CardIo.TInpRole.AtHome)
-        Sensor4.CheckState = myDome.card.Input(CardIo.TInpRole.Shutter_1_Open)
-        Sensor5.CheckState = myDome.card.Input(CardIo.TInpRole.Shutter_1_Close)
-        Sensor6.CheckState = myDome.card.Input(CardIo.TInpRole.Shutter_2_Open)
-        Sensor7.CheckState = myDome.card.Input(CardIo.TInpRole.Shutter_2_Close)
+        Sensor1.CheckState = myDome.card.Inp(CardIo.TInpRole.AzCounter)
+        Sensor3.CheckState = myDome.card.Inp(CardIo.TInpRole.AtHome)
+        Sensor4.CheckState = myDome.card.Inp(CardIo.TInpRole.Shutter_1_Open)
+        Sensor5.CheckState = myDome.card.Inp(CardIo.TInpRole.Shutter_1_Close)
+        Sensor6.CheckState = myDome.card.Inp(CardIo.TInpRole.Shutter_2_Open)
+        Sensor7.CheckState = myDome.card.Inp(CardIo.TInpRole.Shutter_2_Close)
     End Sub
 
     Public Sub DisplayOutDigitalChannelState()

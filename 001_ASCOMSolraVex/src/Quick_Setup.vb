@@ -137,12 +137,11 @@ Public Class Quick_Setup
 
         End Select
 
-        ' Reads the saved count per turn, not the text set on the form above. With 3280 stored:
-        ' max 13120, min -13120, precision Round(3280 / 720) = 5, about one count step per half
-        ' degree.
-        Frm_Config1.Def_DomeAzCounter_Max.Text = 4 * My.Settings.Def_DomeAzCounterFor360
-        Frm_Config1.Def_DomeAzCounter_Min.Text = -4 * My.Settings.Def_DomeAzCounterFor360
-        Frm_Config1.Def_Precision.Text = Math.Round(My.Settings.Def_DomeAzCounterFor360 / 720)
+        ' From the count per turn just set above. With 3280: max 13120, min -13120, precision
+        ' Round(3280 / 720) = 5, about one count step per half degree.
+        Frm_Config1.Def_DomeAzCounter_Max.Text = 4 * CDbl(Frm_Config1.Def_DomeAzCounterFor360.Text)
+        Frm_Config1.Def_DomeAzCounter_Min.Text = -4 * CDbl(Frm_Config1.Def_DomeAzCounterFor360.Text)
+        Frm_Config1.Def_Precision.Text = Math.Round(CDbl(Frm_Config1.Def_DomeAzCounterFor360.Text) / 720)
 
         'repair DomeAzCounterMax for some cards
         If ((Detected_Card_Type = CardTypes.stMiveViaUSBCard_v09) Or (Detected_Card_Type = CardTypes.stMiveViaUSBCard_v10) Or (Detected_Card_Type = CardTypes.stMiveViaUSBCard_v11) Or (Detected_Card_Type = CardTypes.stMiveViaUSBCard_v12)) Then
