@@ -1367,8 +1367,8 @@ Public Class CardIo
 	End Sub
 	Public ReadOnly Property IsFullSystemCalReq As Boolean
 		Get
-			' Only v201 asks the card; every other type reports False.
-			If CardType = CardIo.TCardTypes.stMiveViaUSBCard_v201 Or CardType = CardIo.TCardTypes.stMiveViaUSBCard_v201 Then
+			' Only v201 and v21 ask the card; every other type reports False.
+			If CardType = CardIo.TCardTypes.stMiveViaUSBCard_v201 Or CardType = CardIo.TCardTypes.stMiveViaUSBCard_v21 Then
 				IsFullSystemCalReq = CBool(Card.IsFullSystemCalReq())
 			Else
 				IsFullSystemCalReq = False

@@ -1394,13 +1394,13 @@ Public Class Dome
                 ret = CStr(CInt(Relay_Get_State(Relays.REL_3)))
             Case "Rel_REL_4_Get_State".ToLower
                 ret = CStr(CInt(Relay_Get_State(Relays.REL_4)))
-            Case "Shutter_1_Open_Get_State".ToLower
+            Case "Rel_Shutter_1_Open_Get_State".ToLower
                 ret = CStr(CInt(Relay_Get_State(Relays.REL_SHUTTER_1_OPEN)))
-            Case "Shutter_1_Close_Get_State".ToLower
+            Case "Rel_Shutter_1_Close_Get_State".ToLower
                 ret = CStr(CInt(Relay_Get_State(Relays.REL_SHUTTER_1_CLOSE)))
-            Case "Shutter_2_Open_Get_State".ToLower
+            Case "Rel_Shutter_2_Open_Get_State".ToLower
                 ret = CStr(CInt(Relay_Get_State(Relays.REL_SHUTTER_2_OPEN)))
-            Case "Shutter_2_Close_Get_State".ToLower
+            Case "Rel_Shutter_2_Close_Get_State".ToLower
                 ret = CStr(CInt(Relay_Get_State(Relays.REL_SHUTTER_2_CLOSE)))
             Case "Rel_Dome_CW_Get_State".ToLower
                 ret = CStr(CInt(Relay_Get_State(Relays.DOME_CW)))

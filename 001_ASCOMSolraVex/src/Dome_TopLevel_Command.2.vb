@@ -493,8 +493,8 @@ Partial Module Dome_TopLevel_Command
         Select Case myDome.card.CardType
             Case CardIo.TCardTypes.stMiveViaUSBCard_v21, CardIo.TCardTypes.stMiveViaUSBCard_v201
                 myDome.card.FullSystemCal()
-                If MsgBox("Do you want to save new DomeAz counter for 360 degree value: " & myDome.card.DomeAzCounterFor360) Then
-                    My.Settings.Def_DomeAzCounterFor360 = myDome.card.DomeAzCounterFor360
+                If MsgBox("Do you want to save new DomeAz counter for 360 degree value: " & My.Settings.Def_DomeAzCounterFor360) Then
+                    myDome.card.DomeAzCounterFor360 = My.Settings.Def_DomeAzCounterFor360
                     myDome.DomeProfile.WriteValue(myDome.csDriverID, "Def_DomeAzCounterFor360", My.Settings.Def_DomeAzCounterFor360)
                     My.Settings.Save()
                     My.Settings.Reload()

@@ -110,8 +110,8 @@ Partial Module Dome_TopLevel_Command
         myTelescopeAction.telescope_action_command = command
         myTelescopeAction.ra = ra
         myTelescopeAction.dec = dec
-        myTelescopeAction.ra = alt
-        myTelescopeAction.dec = az
+        myTelescopeAction.alt = alt
+        myTelescopeAction.az = az
         myTelescopeAction.ScriptInfo = ScriptInfo
         ' Entries are appended at the end of Telescope_Action_List. ScriptInfo records where the
         ' command came from, e.g. "Telescope_Relay_Set_State".

@@ -875,8 +875,8 @@ L2:
         Set(ByVal value As CheckState)
             ' Both tests read the Out cache, so which relay is cleared depends on the last
             ' CardState_Current poll.
-            If CInt(Me.DomeRotateCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
-            If CInt(Me.DomeRotateCCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
+            If CInt(Me.DomeRotateCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
+            If CInt(Me.DomeRotateCCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
         End Set
     End Property
     Public Sub DomeRotate(ByVal direction As CardIo.TDomeState, ByVal DeltaAzCounter As Int64)

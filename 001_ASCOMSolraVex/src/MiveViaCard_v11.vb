@@ -788,10 +788,10 @@ Public Class MiveViaCard_v11
             ' The assigned value is ignored. Any assignment clears whichever direction the getters
             ' report as active.
             If DomeRotateCW Then
-                CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
+                CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
             End If
             If DomeRotateCCW Then
-                CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
+                CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
             End If
         End Set
     End Property

@@ -459,7 +459,7 @@ Public Class Weather
         Dim d As Double = 440.8 'kPa K'
         Dim f As Double = 19.48 'K'
 
-        DewPoint = (c * (Math.Log(a * Math.Exp(b * T / (H + c)) * H)) - d) / (f - Math.Log(a * Math.Exp(b * T / (T + c)) * H))
+        DewPoint = (c * (Math.Log(a * Math.Exp(b * T / (T + c)) * H)) - d) / (f - Math.Log(a * Math.Exp(b * T / (T + c)) * H))
         Return DewPoint
     End Function
     ''' <summary>
