@@ -13,13 +13,14 @@ Namespace ASCOM.Utilities
 
     Public Class Util
 
-        ' Waits while the window messages go on being handled.
+        ' Waits while the window messages go on being handled, in steps of the Windows clock tick
+        ' (about 15.6 ms), so a short wait lasts at least one tick as it does on Windows.
         Public Sub WaitForMilliseconds(ByVal Milliseconds As Integer)
             Dim until As Date = Date.UtcNow.AddMilliseconds(Milliseconds)
-            Do While Date.UtcNow < until
+            Do
                 System.Windows.Forms.Application.DoEvents()
-                Threading.Thread.Sleep(Math.Max(0, Math.Min(10, CInt((until - Date.UtcNow).TotalMilliseconds))))
-            Loop
+                Threading.Thread.Sleep(15)
+            Loop While Date.UtcNow < until
         End Sub
 
         ' Speeds go through m/s and temperatures through kelvin; a speed can't become a temperature.
