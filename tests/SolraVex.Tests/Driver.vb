@@ -1,0 +1,65 @@
+Imports System.Threading
+Imports ASCOM.SolraVex.My
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the driver once for all tests as Server.Main does: the main window runs on its own STA
+''' thread, on the Simulator card, past the first-start wizard. Tests act on the window's controls
+''' through Ui and wait for the dome with WaitFor.
+''' </summary>
+Public Module Driver
+
+    Private ReadOnly StartLock As New Object
+    Private m_Started As Boolean
+
+    Public ReadOnly Property Main As MiveViaMain
+        Get
+            SyncLock StartLock
+                If Not m_Started Then Start()
+            End SyncLock
+            Return myDome.MiveViaMainForm
+        End Get
+    End Property
+
+    Private Sub Start()
+        m_Started = True
+        Dim Created As New ManualResetEvent(False)
+        Dim UiThread As New Thread(Sub()
+                                       ' Mono posts the workers' progress through one static control, made by whichever
+                                       ' thread touched WinForms first; under the test runner that is not this one.
+                                       Dim Poster As New Control
+                                       Poster.CreateControl()
+                                       GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, Poster)
+                                       MySettings.Default.Def_Driver_First_Run = False
+                                       MySettings.Default.Def_Card_Name = "Simulator"
+                                       Dim f As MiveViaMain = myDome.MiveViaMainForm
+                                       Created.Set()
+                                       Server.Main()
+                                   End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.IsBackground = True
+        UiThread.Start()
+        Created.WaitOne()
+        WaitFor(Function() myDome.MiveViaMainForm.loaded, 60)
+    End Sub
+
+    ''' <summary>Runs an action on the window's thread, as a click does.</summary>
+    Public Sub Ui(ByVal Action As Action)
+        Main.Invoke(Action)
+    End Sub
+
+    Public Function Ui(Of T)(ByVal Read As Func(Of T)) As T
+        Return CType(Main.Invoke(Read), T)
+    End Function
+
+    ''' <summary>Waits until the condition holds; fails the test after the given seconds.</summary>
+    Public Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Double = 30)
+        Dim Until As Date = Now.AddSeconds(Seconds)
+        Do Until Condition()
+            If Now > Until Then Throw New TimeoutException("condition not reached in " & Seconds & " s; dome az " & myDome.DomeAz & ", shown " & myDome.MiveViaMainForm.LabelCurrentDomePosition.Text)
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+End Module
