@@ -73,7 +73,11 @@ Partial Module Dome_TopLevel_Command
             If Not MiveViaUSB_cardExists_Top(myDome.card) Then
                 Exit Sub
             End If
+            ' Queuing the lines sets Mode to Script_Execution; a preset script runs inside another
+            ' action (Home, Derotate, an inertia step), whose Mode is put back.
+            Dim LastMode As CardIo.TAction = myDome.Mode
             myScriptProcesor.RunScript(myScriptProcesor)
+            myDome.Mode = LastMode
 
             myDome.log.AddToLog(CardIo.TAction.Script_Execution, myDome.DomeAzCounter, ScriptName & " - End")
         End If
@@ -223,8 +227,11 @@ Partial Module Dome_TopLevel_Command
     Public Sub Global_Telescope_Connect()
 
         If myDome.Global_Telescope Is Nothing Then
-            Global_Telescope_Init()
-            myDome.Global_Telescope.Connect = True
+            ' Connected before it is shared: the display drops a telescope that it reads as not
+            ' connected, and would drop this one while it is still connecting.
+            Dim Telescope As New Class_Telescope(My.Settings.Def_Telescope_Type)
+            Telescope.Connect = True
+            myDome.Global_Telescope = Telescope
         End If
 
     End Sub

@@ -441,9 +441,11 @@ Partial Public Class MiveViaMain
 
     Private Sub Button_Restart_USB_Card_Click(sender As Object, e As EventArgs) Handles Button_Restart_USB_Card.Click
         ' Both background workers are stopped before the card reconnects and restarted only after
-        ' it.
+        ' it. The counters are saved first, as on closing, because a card that keeps no counters
+        ' (the Simulator, v10) restores them from the settings when it opens.
         Background_Worker_Stop_Dome_Command()
         Background_Worker_Stop_Dome_State()
+        SaveDomeCounters()
         DomeCardConnect_Top(True, GetCardTypeFromSettings())
         Background_Worker_Start_Dome_Command()
         Background_Worker_Start_Dome_State()
@@ -665,8 +667,8 @@ Partial Public Class MiveViaMain
 
 
             ' The map position is recalculated only while the map window exists and the dome
-            ' action is sync-with-scope.
-            If myDome.F_DomeMap.Created And myDome.DomeAction = TAction.Dome_SyncWithScope_On Then
+            ' is in sync-with-scope mode.
+            If myDome.F_DomeMap.Created And myDome.Mode = TAction.Dome_SyncWithScope_On Then
                 myDome.F_DomeMap.Get_Current_Scope_Position()
                 myDome.F_DomeMap.Calculate_Dome_Position()
             End If
