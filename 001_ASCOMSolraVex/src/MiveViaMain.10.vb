@@ -101,7 +101,7 @@ Partial Public Class MiveViaMain
 
 
     Private Function Draw_SkyCondition_Small(ByVal PictureBox As PictureBox) As Image
-        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim x, y As Integer
         x = 0
@@ -124,6 +124,7 @@ Partial Public Class MiveViaMain
         End Select
 
         Draw_SkyCondition_Small = bm
+        g.Dispose()
 
 
         ' The last drawn image is also kept in a field.
@@ -131,7 +132,7 @@ Partial Public Class MiveViaMain
     End Function
 
     Private Function Draw_SkyCondition(ByVal PictureBox As PictureBox) As Image
-        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim x, y As Integer
         x = 0
@@ -158,13 +159,14 @@ Partial Public Class MiveViaMain
         End Select
 
         Draw_SkyCondition = bm
+        g.Dispose()
 
         Local_SkyCondition_Image = Draw_SkyCondition
     End Function
 
     '------------------ Draw Shutter Link Strength
     Private Function Draw_Shutter_Link(ByVal PictureBox As PictureBox) As Image
-        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim x, y As Integer
         Dim ColorUnder As Color
@@ -224,13 +226,14 @@ Partial Public Class MiveViaMain
         If QualitySize >= 80 Then g.DrawLine(OldPen5, ImageCenterY, ImageCenterX - 16, ImageCenterY - 25, ImageCenterX - 16)
 
         Draw_Shutter_Link = bm
+        g.Dispose()
 
         Local_Shutter_Signal_Image = Draw_Shutter_Link
     End Function
 
     '------------------ Draw Dome State---------------------
     Private Function Draw_Dome_State(ByVal PictureBox As PictureBox) As Image
-        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim x, y As Integer
         x = 0
@@ -270,12 +273,13 @@ Partial Public Class MiveViaMain
         End If
 
         Draw_Dome_State = bm
+        g.Dispose()
 
         Local_Dome_Status_Image = Draw_Dome_State
     End Function
 
     Private Function Draw_Dome_Radar(ByVal PictureBox As PictureBox) As Image
-        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Dim bm As New Bitmap(PictureBox.Width, PictureBox.Height, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim x, y As Integer
 
@@ -402,6 +406,7 @@ Partial Public Class MiveViaMain
 
 
         Draw_Dome_Radar = bm
+        g.Dispose()
 
         Local_Dome_Radar_Image = Draw_Dome_Radar
 
@@ -524,11 +529,15 @@ Partial Public Class MiveViaMain
     End Sub
 
     Private Sub HomeToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HomeToolStripMenuItem.Click
-        Dome_TopLevel_Command.myDome_GoTo_Home_Top()
+        ' Queued like the buttons: the command worker runs the move and its waits, so its pass
+        ' does not clear the move's action under a move run from here.
+        myDome.Mode = CardIo.TAction.Dome_GoToHomePosition
+        Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.Dome_GoToHomePosition, CStr(0), CStr(0), "")
     End Sub
 
     Private Sub ParkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParkToolStripMenuItem.Click
-        Dome_TopLevel_Command.myDome_Park_Top()
+        myDome.Mode = CardIo.TAction.Dome_GoToParkPosition
+        Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.Dome_GoToParkPosition, CStr(0), CStr(0), "")
     End Sub
 
     Private Sub DomeStopToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DomeStopToolStripMenuItem.Click
@@ -536,11 +545,13 @@ Partial Public Class MiveViaMain
     End Sub
 
     Private Sub ShutterOnToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShutterOnToolStripMenuItem.Click
-        Dome_TopLevel_Command.myDomeShutter_Open_Top(1)
+        Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.Shutter_1_Open, CStr(0), CStr(0), "")
+        myDome.Mode = CardIo.TAction.Shutter_1_Open
     End Sub
 
     Private Sub ShutterOffToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShutterOffToolStripMenuItem.Click
-        Dome_TopLevel_Command.myDomeShutter_Close_Top(1)
+        Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.Shutter_1_Close, CStr(0), CStr(0), "")
+        myDome.Mode = CardIo.TAction.Shutter_1_Close
     End Sub
 
     Private Sub ShutterStopToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShutterStopToolStripMenuItem.Click
