@@ -238,10 +238,10 @@ Partial Public Class MiveViaMain
             While Not BackGround_Dome_Command Is Nothing And Not BackGround_Dome_Command.CancellationPending
                 If card Is Nothing = False Then
                     ' _lock is set by the dome state worker while it reads the card. Commands wait
-                    ' in 500 ms steps and check the flag again before sending, so they do not
-                    ' overlap a read.
+                    ' in steps of one card read period and check the flag again before sending, so
+                    ' they do not overlap a read and catch the short gap between two reads.
                     While _lock
-                        Pause_Soft((500))
+                        Pause_Soft(My.Settings.Def_Card_Read_Loop_Time_in_Miliseconds)
                     End While
                     ' After the program-end action, cancellation is requested and the loop ends
                     ' after this pass.
