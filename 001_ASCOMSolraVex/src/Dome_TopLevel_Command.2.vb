@@ -282,7 +282,9 @@ Partial Module Dome_TopLevel_Command
             If myDome.DomeAction = CardIo.TAction.DomeDoNothing Then Exit Sub
             Wait_For_Dome_Stop()
         End While
-
+        ' The dome has stopped: the direction goes back to stop, as MyDome_Stop_Top sets it. The
+        ' Simulator turns on in a direction left here while the next command runs.
+        myDome.Direction = CardIo.TDomeState.DomeStop
 
     End Sub
 
@@ -456,7 +458,7 @@ Partial Module Dome_TopLevel_Command
         If myDome.DeltaAzCounter > 0 Then
             myDome.card.DomeRotate(myDome.Direction, myDome.DeltaAzCounter)
             Wait_For_Dome_Stop()
-
+            myDome.Direction = CardIo.TDomeState.DomeStop
         End If
 
         ExecuteScript_PreSet("After Derotate")
@@ -503,11 +505,18 @@ Partial Module Dome_TopLevel_Command
 
             Case Else
 
+                ' The turn is a CCW rotation. A stop left in the card command (the GoTo above
+                ' stops when the dome is near or moving) would keep DomeState at Stop, so
+                ' CalibrateDome would wait for CCW for ever.
+                myDome.card.DomeCommand = CardIo.TDomeState.DomeRotateCCW
                 ' CalibrateDome is called repeatedly until DomeAction becomes DomeDoNothing. There
                 ' is no other exit.
                 While Not (myDome.DomeAction = CardIo.TAction.DomeDoNothing)
                     myDome.CalibrateDome()
                 End While
+                ' The turn ends with the direction still CCW; the full stop clears it, or the wait
+                ' below would wait on a dome that is still driven.
+                MyDome_Stop_Top()
         End Select
 
         Wait_For_Dome_Stop()
