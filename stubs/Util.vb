@@ -18,7 +18,7 @@ Namespace ASCOM.Utilities
         Public Sub WaitForMilliseconds(ByVal Milliseconds As Integer)
             Dim until As Date = Date.UtcNow.AddMilliseconds(Milliseconds)
             Do
-                System.Windows.Forms.Application.DoEvents()
+                If Not Threading.Thread.CurrentThread.IsThreadPoolThread Then System.Windows.Forms.Application.DoEvents()
                 Threading.Thread.Sleep(15)
             Loop While Date.UtcNow < until
         End Sub

@@ -707,9 +707,10 @@ Partial Module Dome_TopLevel_Command
         While (elapsed < miliseconds)
             Pause_ASCOM(miliseconds)
             ' Elapsed time is measured by the wall clock, so the total covers any extra time
-            ' spent in DoEvents.
+            ' spent in DoEvents. Only the window's thread pumps its messages (under Mono a worker
+            ' thread pumping them froze the window).
             elapsed = CInt(Now.Subtract(t1).TotalMilliseconds)
-            Application.DoEvents()
+            If Not Threading.Thread.CurrentThread.IsThreadPoolThread Then Application.DoEvents()
         End While
 
     End Sub

@@ -372,8 +372,10 @@ Partial Class MiveViaMain
         End If
 
 
-        ' Both 1102 and 1111 get the same handling as 1000: stop rotation, then clear the code.
-        If myDome.DriverError.ErrorNum = 1102 Or myDome.DriverError.ErrorNum = 1111 Then ' Shutter protect error. 
+        ' Both 1102 and 1111 get the same handling as 1000: stop rotation, then clear the code. On
+        ' the v09 card and the Simulator the window's check fakes the shutter's end state for them
+        ' and clears them itself, so they are left to it.
+        If (myDome.DriverError.ErrorNum = 1102 Or myDome.DriverError.ErrorNum = 1111) And Not (myDome.card.CardType = TCardTypes.stMiveViaUSBCard_v09 Or myDome.card.CardType = TCardTypes.stMiveViaUSBCard_Simulator) Then ' Shutter protect error. 
             Dome_TopLevel_Command.Ascom_Dome_Stop_Top()  'Stop Dome Rotating if Shutter protection error
             myDome.DriverError.ErrorNum = 0
         End If

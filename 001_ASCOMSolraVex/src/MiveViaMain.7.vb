@@ -32,7 +32,8 @@ Partial Public Class MiveViaMain
         ' Errors 1101, 1102, 1110 and 1111 are raised further down this method, so they are acted
         ' on at the start of the next pass. On the v09 card or the simulator, the shutter last
         ' commanded is taken to have reached its end stop. Only the first match is handled per
-        ' pass, shutter 1 before shutter 2.
+        ' pass, shutter 1 before shutter 2. The faked end state also ends that shutter's move
+        ' timer, so the error is not raised again on the next pass.
         If myDome.DriverError.ErrorNum = 1101 Or myDome.DriverError.ErrorNum = 1102 Or myDome.DriverError.ErrorNum = 1110 Or myDome.DriverError.ErrorNum = 1111 Then
             If myDome.card.CardType = CardIo.TCardTypes.stMiveViaUSBCard_v09 Or myDome.card.CardType = CardIo.TCardTypes.stMiveViaUSBCard_Simulator Then
                 '
@@ -43,6 +44,7 @@ Partial Public Class MiveViaMain
                     myDome.card.Shutter_1_State = CardIo.TShutterState.ShutterIsOpen
                     myDome.card.Shutter_1_Counter_Set(myDome.card.Shutter_1_Counter_MaxValue)
                     Dome_TopLevel_Command.Shutter_1_Last_Command = CardIo.TShutterState.ShutterStop
+                    myDome.Check_Shutter_1_MoveTime = False
                     myDome.DriverError.ErrorNum = 0
                     Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.DomeDoNothing, CStr(0), CStr(0), "")
                     ' Leaving here skips every check below for this pass, including the link and
@@ -53,6 +55,7 @@ Partial Public Class MiveViaMain
                         myDome.card.Shutter_1_State = CardIo.TShutterState.ShutterIsClose
                         myDome.card.Shutter_1_Counter_Set(0)
                         Dome_TopLevel_Command.Shutter_1_Last_Command = CardIo.TShutterState.ShutterStop
+                        myDome.Check_Shutter_1_MoveTime = False
                         myDome.DriverError.ErrorNum = 0
                         Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.DomeDoNothing, CStr(0), CStr(0), "")
                         Exit Sub
@@ -61,6 +64,7 @@ Partial Public Class MiveViaMain
                             myDome.card.Shutter_2_State = CardIo.TShutterState.ShutterIsOpen
                             myDome.card.Shutter_2_Counter_Set(myDome.card.Shutter_2_Counter_MaxValue)
                             Dome_TopLevel_Command.Shutter_2_Last_Command = CardIo.TShutterState.ShutterStop
+                            myDome.Check_Shutter_2_MoveTime = False
                             myDome.DriverError.ErrorNum = 0
                             Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.DomeDoNothing, CStr(0), CStr(0), "")
                             Exit Sub
@@ -69,6 +73,7 @@ Partial Public Class MiveViaMain
                                 myDome.card.Shutter_2_State = CardIo.TShutterState.ShutterIsClose
                                 myDome.card.Shutter_2_Counter_Set(0)
                                 Dome_TopLevel_Command.Shutter_2_Last_Command = CardIo.TShutterState.ShutterStop
+                                myDome.Check_Shutter_2_MoveTime = False
                                 myDome.DriverError.ErrorNum = 0
                                 Dome_TopLevel_Command.DomeAction_List_Add_Command(CardIo.TAction.DomeDoNothing, CStr(0), CStr(0), "")
                                 Exit Sub
@@ -205,8 +210,9 @@ Partial Public Class MiveViaMain
                     End If
                 End If
                 ' With weather protection on, bad weather while the shutter is not fully closed
-                ' raises 5503 on every pass.
-                If myDome.m_Weather.GetWeatherCondition = Weather.TWeatherCondition.stBad And myDome.GetShutterStatusTxt() <> "Closed" Then myDome.DriverError.ErrorNum = 5503
+                ' raises 5503 on every pass, except while a shutter close already runs: there 5503
+                ' would overwrite that close's end-of-move error before it is handled.
+                If myDome.m_Weather.GetWeatherCondition = Weather.TWeatherCondition.stBad And myDome.GetShutterStatusTxt() <> "Closed" And Not Dome_TopLevel_Command.st_Ascom_Shutter_Close_InProgress Then myDome.DriverError.ErrorNum = 5503
             End If
         End If
 

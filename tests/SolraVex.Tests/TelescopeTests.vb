@@ -155,8 +155,8 @@ Public Class TelescopeTests
                Combo.SelectedIndex = Combo.Items.IndexOf("Simulator Telescope")
                Chooser.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
            End Sub)
-        WaitFor(Function() Ui(Function() System.Windows.Forms.Application.OpenForms.Cast(Of Form).All(Function(f) f.Text <> "ASCOM Telescope Chooser")), 10)
-        Assert.Equal(StandIn, New ASCOM.Utilities.Profile With {.DeviceType = "Dome"}.GetValue("ASCOM.SolraVex.DomeLS", "Telescope ProgId"))
+        ' The choice is written to the profile once the Chooser has closed.
+        WaitFor(Function() New ASCOM.Utilities.Profile With {.DeviceType = "Dome"}.GetValue("ASCOM.SolraVex.DomeLS", "Telescope ProgId") = StandIn, 10)
         Connect()
         Assert.True(Scope.Connected)
     End Sub
