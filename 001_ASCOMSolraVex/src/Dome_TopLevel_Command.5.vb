@@ -234,7 +234,10 @@ Partial Module Dome_TopLevel_Command
       ' An existing file is removed first. The image is always saved as JPEG whatever the
       ' extension, and errors are dropped.
       If My.Computer.FileSystem.FileExists(Filename) Then My.Computer.FileSystem.DeleteFile(Filename)
-      image.Save(Filename, ImageFormat.Jpeg)
+      ' Saved through a managed stream, so the path is opened as the other file calls open it.
+      Using ImageFile As FileStream = File.Create(Filename)
+        image.Save(ImageFile, ImageFormat.Jpeg)
+      End Using
     Catch ex As Exception
     End Try
   End Sub

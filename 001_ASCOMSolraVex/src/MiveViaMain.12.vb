@@ -92,7 +92,7 @@ Partial Public Class MiveViaMain
         Dim RootPath As String = My.Computer.FileSystem.CurrentDirectory
         RootPath = My.Computer.FileSystem.GetParentPath(RootPath)
 
-        Dim LocalImageFile As String = RootPath & "\CurrentSky.jpg"
+        Dim LocalImageFile As String = IO.Path.Combine(RootPath, "CurrentSky.jpg")
 
         ' Image.FromFile keeps the file locked until the image is disposed, so the old image is
         ' released before the file is deleted. On the first call there is no image yet and the

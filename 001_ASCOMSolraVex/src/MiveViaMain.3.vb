@@ -98,7 +98,7 @@ Partial Public Class MiveViaMain
                 ASCOM_SCOPE.CommandString(Command_String)
 
                 ' Monitor Ftp Commands to file 
-                myDome.log.FreeLogAdd("c:\MiveVia\FtpCommands.txt", Now & ";" & Command_String & vbCrLf)
+                myDome.log.FreeLogAdd(myDome.log.GetLogFileName("c:\MiveVia\FtpCommands.txt", "FtpCommands.txt"), Now & ";" & Command_String & vbCrLf)
 
                 ASCOM_SCOPE = Nothing
 
