@@ -184,13 +184,18 @@ Private  Sub MiveVia_Main_Load(sender As Object, e As System.EventArgs) Handles 
             My.Settings.Def_Window_Pos_Y = P.Y
             My.Settings.Save()
         End If
-        SaveDomeCounters()
-
-        ' Settings are written back to the ASCOM profile before the end script runs and the
-        ' workers stop.
-        myDome.Config_Read_Write_to_Registry(DomeProfile, csDriverID, csDriverDescription, TReadWriteSelector.selSave)
 
         ExecuteScript_PreSet("Driver End")
+        ' The end script only queues its lines: the command worker carries them out before the
+        ' counters and settings are saved and the workers stop.
+        Do While (myDome.DomeAction_List.Count > 0 Or myDome.DomeAction <> TAction.DomeDoNothing) And BackGround_Dome_Command.IsBusy And myDome.card.Power_OnOff_Get() = CheckState.Checked
+            Pause_Soft(100)
+        Loop
+        SaveDomeCounters()
+
+        ' Settings are written back to the ASCOM profile after the end script has run and before
+        ' the workers stop.
+        myDome.Config_Read_Write_to_Registry(DomeProfile, csDriverID, csDriverDescription, TReadWriteSelector.selSave)
 
         ' The workers are stopped only when the dome still holds a main form reference.
         If Not myDome.MiveViaMainForm Is Nothing Then
