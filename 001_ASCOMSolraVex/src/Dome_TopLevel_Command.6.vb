@@ -21,9 +21,8 @@ Partial Module Dome_TopLevel_Command
         Start_Script_On_Object_Rise_Offset = My.Settings.Def_Daily_Start_On_Object_Rise_Offset
         Finish_Script_On_Object_Set_Offset = My.Settings.Def_Daily_Start_On_Object_Rise_Offset
 
-        ' Old_Day_Number is 0 until the first call, and DayOfYear is 1 to 366. The first call
-        ' after startup therefore always recomputes the planet and clears the start flag, whatever
-        ' was saved before.
+        ' Old_Day_Number starts from the saved day number, so a restart on the same day keeps the
+        ' start flag; the object is then worked out below.
         If Old_Day_Number <> DateAndTime.Now.DayOfYear Then 'Kui kontrolli tsükkel on käinud ühe päev  siis uuendame kõiki planeetide ajad ning jõudude asetused horizonati
             Old_Day_Number = DateAndTime.Now.DayOfYear
             My.Settings.Def_Daily_Start_Script_OldDayNumber = Old_Day_Number
@@ -35,6 +34,10 @@ Partial Module Dome_TopLevel_Command
             ' The cleared flag is also written to the driver profile, so the profile matches the
             ' settings.
             Config_Read_Write_to_Registry(myDome.DomeProfile, myDome.csDriverID, myDome.csDriverDescription, TReadWriteSelector.selSave) 'Salvestame True Olekud
+        End If
+        If Planet.Name Is Nothing Then
+            Planet = Get_Planet(My.Settings.Def_Daily_Object_Selector)
+            Calculate_Current_Sun_Moon_Position(Planet, My_Date)
         End If
         'Leiame planeedi Rise = Start ja Set = Finihs
 

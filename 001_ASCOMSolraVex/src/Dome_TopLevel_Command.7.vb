@@ -428,12 +428,18 @@ Partial Module Dome_TopLevel_Command
     End Function
 
 
+    ''' <summary>
+    ''' Set while Shutters_Event_Errors_Close_Shutter closes the shutter. Its waits pump the window's
+    ''' messages, so the state display, and these checks, run again inside it.
+    ''' </summary>
+    Private Shutters_Event_Close_In_Progress As Boolean = False
+
     Sub Shutters_Event_Errors_Set()
 
-        ' Checks run only while the shutter status is not exactly "Closed". While it is closed,
-        ' counters and timers hold their last values, so a run of bad readings can carry over into
-        ' the next opening.
-        If GetShutterStatusTxt() <> "Closed" Then
+        ' Checks run only while the shutter status is not exactly "Closed" and no automatic close is
+        ' running. While it is closed, counters and timers hold their last values, so a run of bad
+        ' readings can carry over into the next opening.
+        If GetShutterStatusTxt() <> "Closed" And Not Shutters_Event_Close_In_Progress Then
             ' Calls run in this order, and a later trigger overwrites the ErrorNum of an earlier
             ' one in the same pass. The session and closing-time checks come near the end, so they
             ' take precedence when they fire.
@@ -601,8 +607,7 @@ Partial Module Dome_TopLevel_Command
             Dim Error_ As st_Errors = DriverError.ErrorNum
             DomeAction_List.Clear()
 
-            ' Clearing ErrorNum before closing lets a new trigger be recorded while the close is
-            ' running, and keeps this close from being repeated on the next pass.
+            ' Clearing ErrorNum before closing keeps this close from being repeated on the next pass.
             DriverError.ErrorNum = 0
             DomeAction_List.Clear()
             ' Pending dome actions are dropped so that the close command is the only queued
@@ -610,9 +615,11 @@ Partial Module Dome_TopLevel_Command
             DomeAction_List_Add_Command(TAction.Shutter_Ascom_Close, "0", "0", "")
             ' The 3000 ms pause comes before the wait for the dome to go idle, followed by the
             ' wait itself. The "Post" script therefore runs only after the close has finished or
-            ' the wait has returned.
+            ' the wait has returned. No check triggers a new close meanwhile.
+            Shutters_Event_Close_In_Progress = True
             Pause_Soft(3000)
             Wait_For_Dome_Action(TAction.DomeDoNothing, TAction.DomeDoNothing)
+            Shutters_Event_Close_In_Progress = False
             Shutters_Event_Errors_Close_Shutter_Script_Selector(Error_, "Post")
             ' Clearing the label removes the message left by the trigger that caused this close.
             MiveViaMainForm.Label_Shutter_Emergency_Error.Text = ""

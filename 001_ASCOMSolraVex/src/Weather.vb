@@ -123,10 +123,10 @@ Public Class Weather
 
     ''' <summary>
     ''' Each type block catches its own errors and leaves s_sqmVal at 0. An empty file name skips
-    ''' the read and keeps the last value.
+    ''' the read and keeps the last value, except with the hub, which needs no file.
     ''' </summary>
     Public Sub Read_SqmStatus()
-        If My.Settings.Def_Weather_SQM_Status_FileName = "" Then
+        If My.Settings.Def_Weather_SQM_Status_FileName = "" And My.Settings.Def_Weather_SQM_Type <> "ASCOM Observing Condition Hub" Then
             Exit Sub
         End If
 
@@ -789,7 +789,7 @@ Public Class Weather
             s_Wind_Speed_Current_Value_In_Log = My_CDbl(ReadKeyValue(s_data, "WindSpeedGust"))
             s_OutDoor_Humidity_Current_Value_In_Log = ReadKeyValue(s_data, "Humidity")
             s_OutDoor_Temperature_Current_Value_In_Log = s_InDoor_Temperature_Current_Value_In_Log
-            s_DevPoint_Value_In_Log = ReadKeyValue(s_data, "DewPoint") + " °C"
+            s_DevPoint_Value_In_Log = ReadKeyValue(s_data, "DewPoint")
             s_Rain_Sensor_Status_Flag_In_Log = ReadKeyValue(s_data, "RainFall")
 
             s_sqmVal = ReadKeyValue(s_data, "LighLevel (Mag/sec") 'SQM Value
@@ -1021,14 +1021,13 @@ Public Class Weather
         End If
     End Sub
     ''' <summary>
-    ''' Checks the weather-station type setting rather than a parameter. When the weather station is
-    ''' the hub, it runs from both read paths whatever the cloud sensor type is. Under On Error
+    ''' Runs when the type of the reading path (station or cloud sensor) is the hub. Under On Error
     ''' Resume Next, a property that throws leaves its field at the previous value and the remaining
     ''' properties are still read.
     ''' </summary>
-    Private Sub _Weather_Station_ASCOM_OCH(ByRef s_Date_In_Log As String)
+    Private Sub _Weather_Station_ASCOM_OCH(Station_Type As String, ByRef s_Date_In_Log As String)
         'ASCOM OBSERVING CONDITION HUB
-        If My.Settings.Def_Weather_StationType = "ASCOM Observing Condition Hub" Then
+        If Station_Type = "ASCOM Observing Condition Hub" Then
             ' Make the assignment and connect the device  
             On Error Resume Next
             Dim oObserving As ASCOM.Simulator.ObservingConditions = New ASCOM.Simulator.ObservingConditions()
@@ -1150,7 +1149,7 @@ Public Class Weather
     End Sub
     ''' <summary>
     ''' Calls every reader in turn. Most check Station_Type themselves, so only the configured
-    ''' station's reader changes any field. The AAG and hub readers test settings instead. Exits
+    ''' station's reader changes any field. The AAG reader tests the settings instead. Exits
     ''' early for "None", and for an empty file name except with the observing-conditions hub, which
     ''' needs no file.
     ''' </summary>
@@ -1186,7 +1185,7 @@ Public Class Weather
             _Weather_Station_AAG_Cloud_Sensor(s_Station_Type, s_Log_FileName, s_Date_In_Log_Weather_Station)
 
             'ASCOM OBSERVING CONDITION HUB
-            _Weather_Station_ASCOM_OCH(s_Date_In_Log_Weather_Station)
+            _Weather_Station_ASCOM_OCH(s_Station_Type, s_Date_In_Log_Weather_Station)
 
             'BOLTWOOD Cloud sensor
             _Weather_Station_Boltwood(s_Station_Type, s_Log_FileName, s_Date_In_Log_Weather_Station)
@@ -1274,7 +1273,7 @@ Public Class Weather
             _Weather_Station_Tektite(s_Station_Type, s_Log_FileName, s_Date_In_Log_Cloud_Sensor)
 
             'ASCOM OBSERVING CONDITION HUB
-            _Weather_Station_ASCOM_OCH(s_Date_In_Log_Cloud_Sensor)
+            _Weather_Station_ASCOM_OCH(s_Station_Type, s_Date_In_Log_Cloud_Sensor)
         Catch ex As Exception
             MyMessageWindow("There is a problem with Cloud Sensor station connection", 3, "Cloud Sensor station configuration")
 
