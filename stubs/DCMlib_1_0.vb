@@ -18,7 +18,24 @@ Namespace DCMlib_1_0
 
         ' Returns the handle (1), or 0 when the card isn't there.
         Public Function OpenDevices(ByVal device As Object, ByRef err As UInteger) As Integer
-            Return If(C.Open(Version, err), 1, 0)
+            If Not C.Open(Version, err) Then Return 0
+            C.CcwRelay = Bits(1) : C.CwRelay = Bits(2) : C.Open1 = Bits(3) : C.Close1 = Bits(4) : C.Open2 = 0 : C.Close2 = 0
+            Return 1
+        End Function
+
+        ' Channels 1-4 switch the relays of state-word bits 18, 16, 19, 17 (rotate CCW, rotate CW, shutter
+        ' open, shutter close), channels 5-8 bits 20-23. The old board (firmware below 2) runs each motor
+        ' through a power relay (16, 17) and a direction relay (18, 19): CCW and open switch both.
+        Private Function Bits(ByVal channel As Byte) As ULong
+            Dim old As Boolean = Val(C.Firmware) < 2
+            Select Case channel
+                Case 1 : Return (1UL << 18) Or If(old, 1UL << 16, 0UL)
+                Case 2 : Return 1UL << 16
+                Case 3 : Return (1UL << 19) Or If(old, 1UL << 17, 0UL)
+                Case 4 : Return 1UL << 17
+                Case 5 To 8 : Return 1UL << (channel + 15)
+                Case Else : Return C.Channel(channel)
+            End Select
         End Function
 
         Public Sub CloseDevice(ByVal h As Integer, ByRef err As UInteger)
@@ -33,9 +50,8 @@ Namespace DCMlib_1_0
             C.Act(err, Sub() C.CounterMin = limit, limit)
         End Sub
 
-        ' This card's word has CCW on bit 16 and CW on bit 18.
         Public Function ReadAllDigital(ByVal h As Integer, ByRef err As UInteger) As ULong
-            Return C.Ask(err, Function() C.Word(18, 16))
+            Return C.Ask(err, Function() C.Word())
         End Function
 
         Public Sub CWRotation(ByVal h As Integer, ByVal steps As UShort, ByRef err As UInteger)
@@ -55,11 +71,11 @@ Namespace DCMlib_1_0
         End Sub
 
         Public Sub SetDigitalChannel(ByVal h As Integer, ByVal channel As Byte, ByRef err As UInteger)
-            C.Act(err, Sub() C.Outputs = C.Outputs Or C.Channel(channel), channel)
+            C.Act(err, Sub() C.Outputs = C.Outputs Or Bits(channel), channel)
         End Sub
 
         Public Sub ClearDigitalChannel(ByVal h As Integer, ByVal channel As Byte, ByRef err As UInteger)
-            C.Act(err, Sub() C.Outputs = C.Outputs And Not C.Channel(channel), channel)
+            C.Act(err, Sub() C.Outputs = C.Outputs And Not Bits(channel), channel)
         End Sub
 
         Public Sub ResetCounter(ByVal h As Integer, ByRef err As UInteger)

@@ -43,10 +43,16 @@ Namespace DCMlib
         Friend ThOut1(2), ThOut2(2), ThMode(2) As Byte
         Friend LastError, CallError As UInteger
 
-        ' The move under way: direction (CW -1, CCW +1), length and impulses done so far.
+        ' The output bits of the rotation relays (CCW, CW) and of the shutter relays; the library that
+        ' opens the card sets them. While a rotation relay is on the dome turns and the counters count.
+        Friend CcwRelay As ULong = 1, CwRelay As ULong = 2, Open1 As ULong = 4, Close1 As ULong = 8, Open2 As ULong = 1UL << 24, Close2 As ULong = 1UL << 25
+
+        ' The move under way: direction (CW -1, CCW +1), its relay, length and impulses done so far.
         Private Moving, MoveHome As Boolean
         Private MoveStart, LastTick As Date
         Private MoveDir, MoveSteps, MoveDone As Integer
+        Private MoveRelay As ULong
+        Private Turn As Double
 
         Private Sub New()
             LastTick = Now
@@ -72,6 +78,7 @@ Namespace DCMlib
             SyncLock Me
                 IsOpen = Finds(version)
                 err = If(IsOpen, 0UI, 2UI)
+                CcwRelay = 1UL : CwRelay = 2UL : Open1 = 4UL : Close1 = 8UL : Open2 = 1UL << 24 : Close2 = 1UL << 25
                 If IsOpen Then
                     Dim fw() As String = (Environment.GetEnvironmentVariable("DCMLIB_FIRMWARE") & "").Split(","c)
                     Firmware = If(fw(0) = "", version, fw(0))
@@ -135,22 +142,43 @@ Namespace DCMlib
             End Get
         End Property
 
-        ' Brings the counters up to now: the move steps at Speed impulses per second, the shutter
-        ' encoders count while their OPEN/CLOSE outputs are on.
+        ' Brings the counters up to now: the move steps at Speed impulses per second and switches its
+        ' relay off at the end (a relay switched off earlier ends it); a rotation relay switched on by a
+        ' channel turns the dome at Speed; the shutter encoders count while their OPEN/CLOSE outputs are on.
         Private Sub Advance()
             Dim t As Date = Now
             Dim dt As Double = (t - LastTick).TotalSeconds * Speed
             LastTick = t
             Rotary1 += dt * (OutBit(2) - OutBit(3))
             Rotary2 += dt * (OutBit(24) - OutBit(25))
-            If Not Moving Then Return
+            EndSwitch(Open1, Close1, 14, 15)
+            EndSwitch(Open2, Close2, 26, 27)
+            If Moving And (Outputs And MoveRelay) <> MoveRelay Then Moving = False
+            If Not Moving Then
+                Turn += dt * If((Outputs And CcwRelay) = CcwRelay, 1, If((Outputs And CwRelay) = CwRelay, -1, 0))
+                Dim k As Integer = CInt(Math.Truncate(Turn))
+                Turn -= k
+                Az = Wrap(Az + k)
+                Ext += k
+                Return
+            End If
             Dim n As Integer = CInt(Math.Min(MoveSteps, Math.Floor((t - MoveStart).TotalSeconds * Speed)))
             Az = Wrap(Az + MoveDir * (n - MoveDone))
             Ext += MoveDir * (n - MoveDone)
             MoveDone = n
             If n = MoveSteps Then
                 Moving = False
+                Outputs = Outputs And Not MoveRelay
                 If MoveHome Then Az = 0
+            End If
+        End Sub
+
+        ' The card switches a shutter off when it reaches the end switch (input bit) of the way it runs.
+        Private Sub EndSwitch(ByVal open As ULong, ByVal close As ULong, ByVal openBit As Integer, ByVal closeBit As Integer)
+            If (Outputs And open) = open Then
+                If ((Inputs >> openBit) And 1UL) = 1UL Then Outputs = Outputs And Not open
+            ElseIf (Outputs And close) = close Then
+                If ((Inputs >> closeBit) And 1UL) = 1UL Then Outputs = Outputs And Not close
             End If
         End Sub
 
@@ -171,6 +199,8 @@ Namespace DCMlib
             If CounterMax > CounterMin Then steps = Math.Max(0, Math.Min(steps, free))
             MoveHome = home And (CounterMax <= CounterMin Or steps <= free)
             MoveDir = dir : MoveSteps = steps : MoveDone = 0 : MoveStart = Now
+            MoveRelay = If(dir > 0, CcwRelay, CwRelay)
+            Outputs = (Outputs And Not (CcwRelay Or CwRelay)) Or MoveRelay
             Moving = True
             StartCnt += 1
         End Sub
@@ -184,6 +214,7 @@ Namespace DCMlib
 
         Friend Sub [Stop]()
             Moving = False
+            Outputs = Outputs And Not (CcwRelay Or CwRelay)
         End Sub
 
         Friend ReadOnly Property Busy() As Boolean
@@ -192,11 +223,9 @@ Namespace DCMlib
             End Get
         End Property
 
-        ' The 64-bit state word: outputs, inputs and the rotation relay of the move under way.
-        Friend Function Word(Optional ByVal cwBit As Integer = 1, Optional ByVal ccwBit As Integer = 0) As ULong
-            Dim w As ULong = Outputs Or Inputs
-            If Moving Then w = w Or (1UL << If(MoveDir < 0, cwBit, ccwBit))
-            Return w
+        ' The 64-bit state word: outputs and inputs.
+        Friend Function Word() As ULong
+            Return Outputs Or Inputs
         End Function
 
         ' Output channel ch (1..64) is bit ch - 1 of the state word; another number is status 106.

@@ -108,24 +108,23 @@ Public Class MiveViaCard_v10
 
 #Region "Shutter Board Variables and ECT..."
     ''' <summary>
-    ''' Each name goes to the output number its role is mapped to, not to the role index. An OutRole
-    ''' value outside 0 to 18 throws IndexOutOfRangeException here.
+    ''' Each name goes to its role index, where SetLabelsName reads it.
     ''' </summary>
     Private Sub GetOutputNamesFromDefSettings()
-        OutputName(OutRoleToOutput(CardIo.TOutRole.RotateCCW)) = My.Settings.Def_Relays_Name_01
-        OutputName(OutRoleToOutput(CardIo.TOutRole.RotateCW)) = My.Settings.Def_Relays_Name_02
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Shutter_1_Open)) = My.Settings.Def_Relays_Name_03
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Shutter_1_Close)) = My.Settings.Def_Relays_Name_04
-        OutputName(OutRoleToOutput(CardIo.TOutRole.TelescopeOnOff)) = My.Settings.Def_Relays_Name_05
-        OutputName(OutRoleToOutput(CardIo.TOutRole.CCDOnOff)) = My.Settings.Def_Relays_Name_06
-        OutputName(OutRoleToOutput(CardIo.TOutRole.LightOnOff)) = My.Settings.Def_Relays_Name_07
-        OutputName(OutRoleToOutput(CardIo.TOutRole.FanOnOff)) = My.Settings.Def_Relays_Name_08
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Rel1)) = My.Settings.Def_Relays_Name_09
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Rel2)) = My.Settings.Def_Relays_Name_10
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Rel3)) = My.Settings.Def_Relays_Name_11
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Rel4)) = My.Settings.Def_Relays_Name_12
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Shutter_2_Open)) = My.Settings.Def_Relays_Name_13
-        OutputName(OutRoleToOutput(CardIo.TOutRole.Shutter_2_Close)) = My.Settings.Def_Relays_Name_14
+        OutputName(CardIo.TOutRole.RotateCCW) = My.Settings.Def_Relays_Name_01
+        OutputName(CardIo.TOutRole.RotateCW) = My.Settings.Def_Relays_Name_02
+        OutputName(CardIo.TOutRole.Shutter_1_Open) = My.Settings.Def_Relays_Name_03
+        OutputName(CardIo.TOutRole.Shutter_1_Close) = My.Settings.Def_Relays_Name_04
+        OutputName(CardIo.TOutRole.TelescopeOnOff) = My.Settings.Def_Relays_Name_05
+        OutputName(CardIo.TOutRole.CCDOnOff) = My.Settings.Def_Relays_Name_06
+        OutputName(CardIo.TOutRole.LightOnOff) = My.Settings.Def_Relays_Name_07
+        OutputName(CardIo.TOutRole.FanOnOff) = My.Settings.Def_Relays_Name_08
+        OutputName(CardIo.TOutRole.Rel1) = My.Settings.Def_Relays_Name_09
+        OutputName(CardIo.TOutRole.Rel2) = My.Settings.Def_Relays_Name_10
+        OutputName(CardIo.TOutRole.Rel3) = My.Settings.Def_Relays_Name_11
+        OutputName(CardIo.TOutRole.Rel4) = My.Settings.Def_Relays_Name_12
+        OutputName(CardIo.TOutRole.Shutter_2_Open) = My.Settings.Def_Relays_Name_13
+        OutputName(CardIo.TOutRole.Shutter_2_Close) = My.Settings.Def_Relays_Name_14
     End Sub
     Private Sub GetInputNamesFromDefSettings()
         InputName(CardIo.TInpRole.AzCounter) = My.Settings.Def_Sensor_Name_01
@@ -183,8 +182,6 @@ Public Class MiveViaCard_v10
         For U = 1 To 18
             Me.Out(U) = CheckState.Unchecked
         Next
-        ' Roles must be loaded before names. GetOutputNamesFromDefSettings stores each name at
-        ' OutRoleToOutput(role), which reads the role table filled by the line above.
         GetInputRoleFromDefSettings() 'This function copy input role from setup to shared variables.
         GetOutRoleFromDefSettings() 'This function copy Output role from setup to shared variables.
         GetOutputNamesFromDefSettings() 'This function copy Output names from setup to shared variables.
@@ -610,10 +607,6 @@ L2:
         End Get
     End Property
 
-    ''' <summary>
-    ''' Same order as in CardInit, because names are placed through the role table loaded just
-    ''' before.
-    ''' </summary>
     Public Sub SetInpOutRolesAndNamesFromDefSettings()
         GetInputRoleFromDefSettings() 'This function copy input role from setup to shared variables.
         GetOutRoleFromDefSettings() 'This function copy Output role from setup to shared variables.
@@ -874,9 +867,10 @@ L2:
         End Get
         Set(ByVal value As CheckState)
             ' Both tests read the Out cache, so which relay is cleared depends on the last
-            ' CardState_Current poll.
-            If CInt(Me.DomeRotateCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
-            If CInt(Me.DomeRotateCCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
+            ' CardState_Current poll. Each direction runs on the other role's channel (see the
+            ' setters above), and that channel is cleared.
+            If CInt(Me.DomeRotateCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
+            If CInt(Me.DomeRotateCCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
         End Set
     End Property
     Public Sub DomeRotate(ByVal direction As CardIo.TDomeState, ByVal DeltaAzCounter As Int64)

@@ -787,11 +787,13 @@ Public Class MiveViaCard_v11
         Set(ByVal value As CheckState)
             ' The assigned value is ignored. Any assignment clears whichever direction the getters
             ' report as active.
+            ' Each direction runs on the other role's channel (see the setters above), and that
+            ' channel is cleared.
             If DomeRotateCW Then
-                CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
+                CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
             End If
             If DomeRotateCCW Then
-                CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
+                CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
             End If
         End Set
     End Property

@@ -572,10 +572,11 @@ Public Class MiveViaCard_v20
         Get
             If CardCounts > 0 Then
                 CardExists = True
-                ' With a card counted, any nonzero error except 33 reports the card as absent, so
-                ' a single failed call makes later state reads return 0.
+                ' With a card counted, any nonzero error except 33 and 112 (stand-by, which
+                ' DomeState reports) reports the card as absent, so a single failed call makes
+                ' later state reads return 0.
                 If myDome.CardError.ErrorNum > 0 And _
-                      myDome.CardError.ErrorNum <> 33 Then
+                      myDome.CardError.ErrorNum <> 33 And myDome.CardError.ErrorNum <> 112 Then
                     CardExists = False
                 End If
 
