@@ -251,8 +251,9 @@ Public Class DomeScriptProcesor
     End Sub
 
     Public Function GetScriptFileName(ByVal ScriptName As String) As String
-        ' Example: directory C:\Scripts and name Open give C:\Scripts\Open.txt.
-        GetScriptFileName = My.Settings.Def_Script_Directory & "\" & ScriptName & ".txt"
+        ' Example: directory C:\Scripts and name Open give C:\Scripts\Open.txt. A relative directory is taken
+        ' from the current folder (Mono finds a file by a backslashed name only in a full path).
+        GetScriptFileName = IO.Path.GetFullPath(My.Settings.Def_Script_Directory & "\" & ScriptName & ".txt")
     End Function
 
     Public Sub Script_Save_From_RichTextBox(ByVal ScriptName As String, ByVal ScriptRichTextBox As RichTextBox)
