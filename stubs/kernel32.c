@@ -1,7 +1,8 @@
 /* Stand-in for Windows kernel32's GetPrivateProfileStringA (Weather.vb's Declare, ANSI strings and a
    StringBuilder buffer): reads KEY in [SECTION] of an INI file, names matched without regard to case.
    Copies the value, or the default when the file, section or key is missing, into the buffer (cut to
-   size-1 characters) and returns the number of characters copied. Backslashes in the file name are
+   size-1 characters) and returns the number of characters copied. A value in a pair of quotes is
+   given without them. Backslashes in the file name are
    read as slashes. Built as libkernel32.so beside the .exe:
    gcc -shared -fPIC -O2 -o libkernel32.so kernel32.c */
 #include <stdio.h>
@@ -48,8 +49,11 @@ int GetPrivateProfileStringA(const char *section, const char *key, const char *d
             } else if (inSection && (eq = strchr(p, '=')) != NULL) {
                 *eq = '\0';
                 if (strcasecmp(trim(p), key) == 0) {
+                    char *v = trim(eq + 1);
+                    size_t n = strlen(v);
+                    if (n >= 2 && (v[0] == '"' || v[0] == '\'') && v[n - 1] == v[0]) { v[n - 1] = '\0'; v++; }
                     fclose(f);
-                    return copy_out(trim(eq + 1), buffer, size);
+                    return copy_out(v, buffer, size);
                 }
             }
         }
