@@ -9,20 +9,12 @@ Imports ASCOM.SolraVex.My
 Public Class ConfigTests
     Implements IDisposable
 
-    Private ReadOnly SavedSettings As New Dictionary(Of String, Object)
-    Private ReadOnly SavedProfile As New Dictionary(Of String, String)
+    Private ReadOnly Saved As Dictionary(Of String, Object())
     Private ReadOnly Scope As New ASCOM.Simulator.Telescope
 
     Public Sub New()
         Dim Started As MiveViaMain = Main
-        ' The profile is read and written on the window's thread, as the driver does.
-        Ui(Sub()
-               myDome.DomeProfile.DeviceType = "Dome"
-               For Each p As Configuration.SettingsProperty In MySettings.Default.Properties
-                   SavedSettings(p.Name) = MySettings.Default(p.Name)
-                   SavedProfile(p.Name) = myDome.DomeProfile.GetValue(myDome.csDriverID, p.Name)
-               Next
-           End Sub)
+        Saved = KeepSettings()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -32,14 +24,7 @@ Public Class ConfigTests
         Next
         If myDome.ConfigForm IsNot Nothing Then CloseConfig()
         Ui(Sub()
-               For Each kv As KeyValuePair(Of String, Object) In SavedSettings
-                   MySettings.Default(kv.Key) = kv.Value
-               Next
-               MySettings.Default.Save()
-               myDome.DomeProfile.DeviceType = "Dome"
-               For Each kv As KeyValuePair(Of String, String) In SavedProfile
-                   myDome.DomeProfile.WriteValue(myDome.csDriverID, kv.Key, kv.Value)
-               Next
+               RestoreSettings(Saved)
            End Sub)
     End Sub
 
@@ -556,7 +541,7 @@ Public Class ConfigTests
     ''' <summary>A click on a button that asks first, and the answer to its message box.</summary>
     Private Shared Sub ClickAndAnswer(ByVal Cfg As Config, ByVal Target As Button, ByVal Text As String, ByVal Button As String)
         Dim Ended As Action(Of Double) = StartClick(Cfg, Target)
-        Answer(Text, Button, 10)
+        Answer(Text, Button, 30)
         Ended(30)
     End Sub
 

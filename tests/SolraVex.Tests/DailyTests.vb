@@ -10,20 +10,14 @@ Imports ASCOM.SolraVex.Dome_TopLevel_Command
 Public Class DailyTests
     Implements IDisposable
 
-    Private ReadOnly SavedSettings As New Dictionary(Of String, Object)
-    Private ReadOnly SavedProfile As New Dictionary(Of String, String)
+    Private ReadOnly Saved As Dictionary(Of String, Object())
     Private ReadOnly Scripts As String = IO.Path.Combine(My.Computer.FileSystem.CurrentDirectory, "Scripts")
     Private ReadOnly Written As New List(Of String)
 
     Public Sub New()
         Dim Started As MiveViaMain = Main
-        Ui(Sub()
-               myDome.DomeProfile.DeviceType = "Dome"
-               For Each p As Configuration.SettingsProperty In MySettings.Default.Properties
-                   SavedSettings(p.Name) = MySettings.Default(p.Name)
-                   SavedProfile(p.Name) = myDome.DomeProfile.GetValue(myDome.csDriverID, p.Name)
-               Next
-           End Sub)
+
+        Saved = KeepSettings()
         Dim s = MySettings.Default
         ' The site stays as it is: the daily run works out the Sun for it once a day. The scripts folder is a full
         ' path, as Mono maps the backslash the driver adds only in a full path.
@@ -44,14 +38,7 @@ Public Class DailyTests
             IO.File.Delete(f)
         Next
         Ui(Sub()
-               For Each kv As KeyValuePair(Of String, Object) In SavedSettings
-                   MySettings.Default(kv.Key) = kv.Value
-               Next
-               MySettings.Default.Save()
-               myDome.DomeProfile.DeviceType = "Dome"
-               For Each kv As KeyValuePair(Of String, String) In SavedProfile
-                   myDome.DomeProfile.WriteValue(myDome.csDriverID, kv.Key, kv.Value)
-               Next
+               RestoreSettings(Saved)
                Global_Telescope_DisConnect()
                For Each a In {TAction.Relay_Light_Off, TAction.Relay_Fan_Off, TAction.Relay_CCD_Off}
                    DomeAction_List_Add_Command(a, "0", "0", "")

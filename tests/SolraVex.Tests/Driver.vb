@@ -62,4 +62,30 @@ Public Module Driver
         Loop
     End Sub
 
+    ''' <summary>Every setting with its profile value, read on the window's thread as the driver reads them.</summary>
+    Public Function KeepSettings() As Dictionary(Of String, Object())
+        Dim Saved As New Dictionary(Of String, Object())
+        Ui(Sub()
+               myDome.DomeProfile.DeviceType = "Dome"
+               For Each p As Configuration.SettingsProperty In MySettings.Default.Properties
+                   Saved(p.Name) = {MySettings.Default(p.Name), myDome.DomeProfile.GetValue(myDome.csDriverID, p.Name)}
+               Next
+           End Sub)
+        Return Saved
+    End Function
+
+    ''' <summary>Puts back the settings, saved, and the profile values that KeepSettings read.</summary>
+    Public Sub RestoreSettings(ByVal Saved As Dictionary(Of String, Object()))
+        Ui(Sub()
+               For Each kv As KeyValuePair(Of String, Object()) In Saved
+                   MySettings.Default(kv.Key) = kv.Value(0)
+               Next
+               MySettings.Default.Save()
+               myDome.DomeProfile.DeviceType = "Dome"
+               For Each kv As KeyValuePair(Of String, Object()) In Saved
+                   myDome.DomeProfile.WriteValue(myDome.csDriverID, kv.Key, CStr(kv.Value(1)))
+               Next
+           End Sub)
+    End Sub
+
 End Module

@@ -10,8 +10,7 @@ Imports ASCOM.SolraVex.My
 Public Class QuickSetupTests
     Implements IDisposable
 
-    Private ReadOnly SavedSettings As New Dictionary(Of String, Object)
-    Private ReadOnly SavedProfile As New Dictionary(Of String, String)
+    Private ReadOnly Saved As Dictionary(Of String, Object())
     Private ReadOnly TableFile As String
     Private ReadOnly SavedTableText As String
     Private ReadOnly SavedTable As Long()
@@ -22,13 +21,8 @@ Public Class QuickSetupTests
 
     Public Sub New()
         Dim Started As MiveViaMain = Main
-        Ui(Sub()
-               myDome.DomeProfile.DeviceType = "Dome"
-               For Each p As Configuration.SettingsProperty In MySettings.Default.Properties
-                   SavedSettings(p.Name) = MySettings.Default(p.Name)
-                   SavedProfile(p.Name) = myDome.DomeProfile.GetValue(myDome.csDriverID, p.Name)
-               Next
-           End Sub)
+
+        Saved = KeepSettings()
         TableFile = CStr(myDome.log.GetLogFileName("", Dome_Inertia_Table_FileName))
         If File.Exists(TableFile) Then SavedTableText = File.ReadAllText(TableFile)
         SavedTable = CType(Dome_Inertia_Table.Clone(), Long())
@@ -53,14 +47,7 @@ Public Class QuickSetupTests
         ' A calibration stopped half way keeps its loose compare precision of 50.
         myDome.DomePositionComparePrecision = SavedPrecision
         Ui(Sub()
-               For Each kv As KeyValuePair(Of String, Object) In SavedSettings
-                   MySettings.Default(kv.Key) = kv.Value
-               Next
-               MySettings.Default.Save()
-               myDome.DomeProfile.DeviceType = "Dome"
-               For Each kv As KeyValuePair(Of String, String) In SavedProfile
-                   myDome.DomeProfile.WriteValue(myDome.csDriverID, kv.Key, kv.Value)
-               Next
+               RestoreSettings(Saved)
                ' The card again with the settings as they were, as step 1 connects it.
                If Wizard IsNot Nothing Then
                    Background_Worker_Stop_Dome_Command()
