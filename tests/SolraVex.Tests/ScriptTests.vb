@@ -139,6 +139,10 @@ Public Class ScriptTests
             Assert.InRange(myDome.DomeAz, 29, 31)
         Finally
             RemoveHandler Main.FormClosing, KeepOpen
+            ' The closing gives up waiting for a worker after a few seconds; each is started again once it has ended.
+            For Each Worker In {Main.BackGround_Telescope_State, Main.BackGround_Ftp, Main.BackGround_Dome_State, Main.BackGround_Dome_Command}
+                WaitFor(Function() Not Worker.IsBusy, 30)
+            Next
             Ui(Sub()
                    Background_Worker_Start_Telescope_State()
                    Background_Worker_Start_FTP()
