@@ -469,6 +469,9 @@ Public Class ConfigTests
 
     ''' <summary>The telescope driver Select Scope keeps in the profile.</summary>
     Private Shared Function ChooseScope(ByVal ProgId As String) As String
+        ' A telescope object left by an earlier job keeps the driver it was made with: dropped first, as Disconnect does.
+        If myDome.Global_Telescope IsNot Nothing Then Ui(Sub() Main.ButtonTelescopeConnect.PerformClick())
+        WaitFor(Function() myDome.Global_Telescope Is Nothing AndAlso myDome.Telescope_Action_List.Count = 0, 150)
         Return Ui(Function()
                       Dim p As New ASCOM.Utilities.Profile With {.DeviceType = "Dome"}
                       Dim Old As String = p.GetValue(myDome.csDriverID, "Telescope ProgId")
