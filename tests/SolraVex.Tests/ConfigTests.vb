@@ -57,10 +57,11 @@ Public Class ConfigTests
         Assert.NotEqual(0, myDome.DomeRotateCounter)
         ' Derotate turns the dome back through the counts it has wound: Mode holds the derotate.
         Ui(Sub() Main.ButtonDerotate.PerformClick())
+        WaitFor(Function() myDome.Slewing() AndAlso myDome.Mode = CardIo.TAction.Dome_Derotate, 30)
         Main.BeginInvoke(New MethodInvoker(Sub() Main.ConfigToolStripMenuItem.PerformClick()))
         Answer("Stop all dome operations before open Config window", "OK", 30)
         WaitFor(Function() myDome.ConfigForm Is Nothing, 10)
-        WaitFor(Function() myDome.Mode = CardIo.TAction.DomeDoNothing AndAlso myDome.DomeAction_List.Count = 0 AndAlso Not myDome.Slewing(), 120)
+        WaitFor(Function() Idle(), 120)
         Dim Cfg As Config = OpenConfig()
         Assert.True(Ui(Function() Cfg.Visible))
     End Sub
@@ -588,14 +589,22 @@ Public Class ConfigTests
     Private Shared Sub GoToAz(ByVal Az As Double)
         If Math.Abs(myDome.DomeRotateCounter) > MySettings.Default.Def_DomeAzCounterFor360 / 4 Then
             Ui(Sub() Main.ButtonDerotate.PerformClick())
-            WaitFor(Function() myDome.DomeAction_List.Count = 0 AndAlso myDome.Mode = CardIo.TAction.DomeDoNothing AndAlso Not myDome.Slewing(), 90)
+            WaitFor(Function() Idle(), 90)
         End If
         Ui(Sub()
                Main.CurrentDomeGoToPosition.Text = CStr(Math.Round(Az))
                Main.ButtonGoTo.PerformClick()
            End Sub)
-        WaitFor(Function() Math.Abs(myDome.DomeAz - Math.Round(Az)) < 1 AndAlso Not myDome.Slewing() AndAlso myDome.Mode = CardIo.TAction.DomeDoNothing, 90)
+        WaitFor(Function() Math.Abs(myDome.DomeAz - Math.Round(Az)) < 1 AndAlso Idle(), 90)
     End Sub
+
+    ''' <summary>
+    ''' Nothing queued or moving, and the command worker past the end of its last command, where it clears the
+    ''' action and the mode: a mode set by a button before then is cleared with them.
+    ''' </summary>
+    Private Shared Function Idle() As Boolean
+        Return myDome.DomeAction_List.Count = 0 AndAlso myDome.DomeAction = CardIo.TAction.DomeDoNothing AndAlso myDome.Mode = CardIo.TAction.DomeDoNothing AndAlso Not myDome.Slewing()
+    End Function
 
     ''' <summary>Hours or degrees from "[-]d:mm:ss".</summary>
     Private Shared Function Sexa(ByVal Text As String) As Double

@@ -37,14 +37,17 @@ Public Class DailyTests
         For Each f In Written
             IO.File.Delete(f)
         Next
+        ' The telescope is let go through its queue, once the slew queued to it is over, as its Disconnect button does.
+        WaitFor(Function() myDome.Telescope_Action_List.Count = 0 AndAlso myDome.Telescope_Action_Command = myDome.Telescope_Cmd.DoNothing, 150)
         Ui(Sub()
                RestoreSettings(Saved)
-               Global_Telescope_DisConnect()
+               If myDome.Global_Telescope IsNot Nothing Then Telescope_Action_List_Add_Command(myDome.Telescope_Cmd.Disconnect, 0, 0, 0, 0, "")
                For Each a In {TAction.Relay_Light_Off, TAction.Relay_Fan_Off, TAction.Relay_CCD_Off}
                    DomeAction_List_Add_Command(a, "0", "0", "")
                Next
            End Sub)
-        WaitFor(Function() myDome.card.LightOnOff = CheckState.Unchecked And myDome.card.FanOnOff = CheckState.Unchecked And myDome.card.CCDOnOff = CheckState.Unchecked, 10)
+        WaitFor(Function() myDome.card.LightOnOff = CheckState.Unchecked And myDome.card.FanOnOff = CheckState.Unchecked And myDome.card.CCDOnOff = CheckState.Unchecked AndAlso
+                    myDome.Global_Telescope Is Nothing AndAlso myDome.Telescope_Action_List.Count = 0, 30)
     End Sub
 
     Private Sub Script(ByVal Name As String, ByVal Relay As String)
