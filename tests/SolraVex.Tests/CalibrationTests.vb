@@ -20,8 +20,8 @@ Public Class CalibrationTests
         Dim D As New Dome
         Try
             D.Action("Calibrate_Dome_Az_Encoder", "")
-            ClickOk("Do you want start dome calibration?", 60)
-            ClickOk("Calibration Done", 180)
+            Answer("Do you want start dome calibration?", "OK", 60)
+            Answer("Calibration Done", "OK", 180)
             WaitFor(Function() myDome.DomeAction_List.Count = 0 AndAlso myDome.DomeAction = CardIo.TAction.DomeDoNothing AndAlso Not myDome.Slewing(), 60)
 
             Assert.InRange(MySettings.Default.Def_DomeAzCounterFor360, 345, 359)
@@ -90,24 +90,5 @@ Public Class CalibrationTests
         End Try
     End Function
 
-    ''' <summary>Answers OK on the message box the driver shows with this text.</summary>
-    Private Shared Sub ClickOk(ByVal Text As String, ByVal Seconds As Double)
-        Dim Box As Form = Nothing
-        WaitFor(Function()
-                    Box = OpenForms().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)).StartsWith(Text))
-                    Return Box IsNot Nothing
-                End Function, Seconds)
-        Box.Invoke(New MethodInvoker(Sub() Box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()))
-        WaitFor(Function() Not OpenForms().Contains(Box), 10)
-    End Sub
-
-    ''' <summary>The open forms; the window threads change the list while it is read.</summary>
-    Private Shared Function OpenForms() As Form()
-        Try
-            Return System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray()
-        Catch ex As InvalidOperationException
-            Return New Form() {}
-        End Try
-    End Function
 
 End Class

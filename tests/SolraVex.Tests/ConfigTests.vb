@@ -549,35 +549,6 @@ Public Class ConfigTests
         Ended(30)
     End Sub
 
-    ''' <summary>Presses a button of the message box the driver shows with this text.</summary>
-    Private Shared Sub Answer(ByVal Text As String, ByVal Button As String, ByVal Seconds As Double)
-        Dim Box As Form = Nothing
-        WaitFor(Function()
-                    Box = Boxes().FirstOrDefault(Function(f) BoxText(f).StartsWith(Text))
-                    Return Box IsNot Nothing
-                End Function, Seconds)
-        Box.Invoke(New MethodInvoker(Sub() Box.Controls.OfType(Of Button)().First(Function(b) b.Text = Button).PerformClick()))
-        WaitFor(Function() Not OpenForms().Contains(Box), 10)
-    End Sub
-
-    ''' <summary>The message boxes open now, and the text of one.</summary>
-    Private Shared Function Boxes() As Form()
-        Return OpenForms().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
-    End Function
-
-    Private Shared Function BoxText(ByVal Box As Form) As String
-        Return CStr(Box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Box))
-    End Function
-
-    ''' <summary>The open forms; the window threads change the list while it is read.</summary>
-    Private Shared Function OpenForms() As Form()
-        Try
-            Return System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray()
-        Catch ex As InvalidOperationException
-            Return New Form() {}
-        End Try
-    End Function
-
     Private Shared Function DialogField(Of T)(ByVal Dialog As FileDialog, ByVal Name As String) As T
         Return CType(GetType(FileDialog).GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dialog), T)
     End Function

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 Imports ASCOM.SolraVex.My
 
@@ -87,5 +88,34 @@ Public Module Driver
                Next
            End Sub)
     End Sub
+
+    ''' <summary>Presses a button of the message box the driver shows with this text.</summary>
+    Public Sub Answer(ByVal Text As String, ByVal Button As String, ByVal Seconds As Double)
+        Dim Box As Form = Nothing
+        WaitFor(Function()
+                    Box = Boxes().FirstOrDefault(Function(f) BoxText(f).StartsWith(Text))
+                    Return Box IsNot Nothing
+                End Function, Seconds)
+        Box.Invoke(New MethodInvoker(Sub() Box.Controls.OfType(Of Button)().First(Function(b) b.Text = Button).PerformClick()))
+        WaitFor(Function() Not OpenForms().Contains(Box), 10)
+    End Sub
+
+    ''' <summary>The message boxes open now, and the text of one.</summary>
+    Public Function Boxes() As Form()
+        Return OpenForms().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToArray()
+    End Function
+
+    Public Function BoxText(ByVal Box As Form) As String
+        Return CStr(Box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Box))
+    End Function
+
+    ''' <summary>The open forms; the window threads change the list while it is read.</summary>
+    Public Function OpenForms() As Form()
+        Try
+            Return System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray()
+        Catch ex As InvalidOperationException
+            Return New Form() {}
+        End Try
+    End Function
 
 End Module

@@ -172,25 +172,6 @@ Public Class QuickSetupTests
         End Sub
     End Class
 
-    ''' <summary>Presses a button of the message box the driver shows with this text.</summary>
-    Private Shared Sub Answer(ByVal Text As String, ByVal Button As String, ByVal Seconds As Double)
-        Dim Box As Form = Nothing
-        WaitFor(Function()
-                    Box = OpenForms().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)).StartsWith(Text))
-                    Return Box IsNot Nothing
-                End Function, Seconds)
-        Box.Invoke(New MethodInvoker(Sub() Box.Controls.OfType(Of Button)().First(Function(b) b.Text = Button).PerformClick()))
-        WaitFor(Function() Not OpenForms().Contains(Box), 10)
-    End Sub
-
-    ''' <summary>The open forms; the window threads change the list while it is read.</summary>
-    Private Shared Function OpenForms() As Form()
-        Try
-            Return System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray()
-        Catch ex As InvalidOperationException
-            Return New Form() {}
-        End Try
-    End Function
 #End Region
 
 End Class
