@@ -124,12 +124,7 @@ Public Class CardDriverTests
             S.Def_CloseShutter_Automatically_Card_Cloud_Sensor_Enable = True
             S.Def_CloseShutter_Automatically_Card_Cloud_Sensor_CMax = 1
             UseCard(Type, Library, Firmware, {1, 2, 3, 4, 6})
-            Try
-                WaitFor(Function() Probe.GetAutoCloseTime(Err) = 60, 10)
-            Catch ex As Exception
-                IO.File.WriteAllText("/tmp/h13_diag3.txt", "T " & Probe.GetAutoCloseTime(Err) & " err " & Err & " cerr " & myDome.CardError.ErrorNum & " type " & myDome.card.CardType.ToString() & " rain " & MySettings.Default.Def_CloseShutter_Automatically_Card_Rain_Sensor_Enable & " ct " & Get_Auto_Close_Time_From_Settings() & " imp " & Probe.GetImpPerTurn(Err) & " stop " & Probe.GetStopTime(Err) & " deb " & Probe.GetDebounceTimeInputs(Err) & " sent " & Probe.Commands_sent & " fw " & Probe.GetVersionFirmware(Err) & " pw " & Probe.GetPowerState(Err) & " name " & MySettings.Default.Def_Card_Name & " th " & Probe.GetTherm1Hist(Err) & " lv " & Probe.GetLowVoltageMain(Err) & " dbg " & MySettings.Default.Def_DebounceTime_Sensors)
-                Throw
-            End Try
+            WaitFor(Function() Probe.GetAutoCloseTime(Err) = 60, 10)
             WaitFor(Function() Ui(Function() Main.Label_TemperatureInDome.Text.StartsWith("21.5") AndAlso Main.Label_ShutterLinkStrength.Text.StartsWith("077") AndAlso Main.Label_Preassure.Text.StartsWith("1013.0") AndAlso Main.Label_CardBatteryPower.Text.StartsWith("12.60")), 20)
 
             S.Def_Temp_In_Treshold = 5.5 : S.Def_Temp_In_ActiveRelay1 = "Fan" : S.Def_Temp_In_Active_If_Biger_Lower = "Lower" : S.Def_Temp_In_Hist = 2
@@ -221,13 +216,16 @@ Public Class CardDriverTests
         Return Kept.Select(Function(Name) MySettings.Default(Name)).ToArray()
     End Function
 
-    ''' <summary>The card's inputs cleared and its power on, the kept settings back, the Simulator plugged in again.</summary>
+    ''' <summary>The card's inputs cleared and its power on, the kept settings back on it, the Simulator plugged in again.</summary>
     Private Shared Sub Restore(ByVal Saved() As Object)
         Card.Inputs = 0
         Card.PowerState = 0
         For i As Integer = 0 To Kept.Length - 1
             MySettings.Default(Kept(i)) = Saved(i)
         Next
+        ' The card keeps the auto-close events it was given, and the next card connected reads them back into the
+        ' settings: they are put back too.
+        Ui(Sub() myDome.card.Shutter_AutoClose_Events = 0)
         UseCard(TCardTypes.stMiveViaUSBCard_Simulator, Nothing, Nothing, Nothing)
     End Sub
 
