@@ -33,6 +33,13 @@ Public Class CalibrationTests
             ' The turn winds the dome past its derotate limit; unwind it as Quick Setup does.
             D.Action("Dome_Derotate", "")
             WaitFor(Function() myDome.DomeRotateCounter = 0 AndAlso myDome.DomeAction_List.Count = 0 AndAlso Not myDome.Slewing(), 120)
+            ' The calibration zeroed the azimuth counter where home first showed, not the cable counter: the azimuth
+            ' counter is zeroed again where the cable hangs straight, as Config's Reset Dome Az Counter does.
+            Ui(Sub()
+                   MySettings.Default.Def_Dome_Counter_Az = 0
+                   myDome.card.CardResetCounter(MySettings.Default.Def_Sensor_Role_Number_01_Az_Counter)
+                   myDome.DomeAzCounter = 0
+               End Sub)
         End Try
     End Sub
 

@@ -150,6 +150,13 @@ Public Class ConfigTests
         CloseConfig()
         WaitFor(Function() Ui(Function() Main.S_Label_Dome_Counter_Az.Text = "Az: 0| "), 10)
         Assert.Equal(0L, MySettings.Default.Def_Dome_Counter_Az)
+
+        ' For the tests after, both counters are zeroed again where the cable hangs straight.
+        Ui(Sub() Main.ButtonDerotate.PerformClick())
+        WaitFor(Function() myDome.DomeRotateCounter = 0 AndAlso Idle(), 90)
+        Cfg = OpenConfig()
+        Click(Cfg, Cfg.Button_Reset_Dome_Counter)
+        CloseConfig()
     End Sub
 
     <Fact>
