@@ -1,6 +1,7 @@
 ' Stand-in for the USB dome card that the maker's DCMlib 1.0, 2.0, 3.0 and 3.51 libraries talk to: a plain
 ' in-memory card, one per process, shared by the four DCMClass stand-ins. The project's calls set and read
-' its outputs, counters and settings; its inputs and sensor readings are values a run or a test sets.
+' its outputs, counters and settings; its inputs and sensor readings are values a run or a test sets,
+' but for the end switches that its running shutters trip.
 ' Environment (read when a library looks for the card):
 '   DCMLIB_CARD      "1.0" | "2.0" | "3.0" | "3.51": the library that finds a card; unset = no card.
 '   DCMLIB_FIRMWARE  "main[,rotary]": firmware texts the card reports (default: the DCMLIB_CARD value;
@@ -20,10 +21,14 @@ Namespace DCMlib
         Public Inputs As ULong
         Public TempIn, TempOut, TempHum, Hum, Pressure As Single
         Public Analog1, Analog2, MainAnalog1, MainAnalog2 As Single
-        Public LinkStrength, PortCom As Integer
+        ' Link strength in per cent, as libraries 2.0 and 3.x report it: a good link unless set.
+        Public LinkStrength As Integer = 100, PortCom As Integer
         Public In230 As Boolean
         ' Shutter encoders on the rotary board: they count while an OPEN (+) or CLOSE (-) output is on.
         Public Rotary1, Rotary2 As Double
+        ' Impulses a shutter runs from closed to open; its switches trip at either end of that travel.
+        Public Travel As Double = 2500
+        Private Pos1, Pos2 As Double
         ' 0 on, 1 stand-by, 2 update_rf, 3 update_rs, 4 low supply voltage.
         Public PowerState As Byte
         ' Impulses per second of the dome and shutter motors.
@@ -151,8 +156,8 @@ Namespace DCMlib
             LastTick = t
             Rotary1 += dt * (OutBit(2) - OutBit(3))
             Rotary2 += dt * (OutBit(24) - OutBit(25))
-            EndSwitch(Open1, Close1, 14, 15)
-            EndSwitch(Open2, Close2, 26, 27)
+            EndSwitch(Open1, Close1, 14, 15, Pos1, dt)
+            EndSwitch(Open2, Close2, 26, 27, Pos2, dt)
             If Moving And (Outputs And MoveRelay) <> MoveRelay Then Moving = False
             If Not Moving Then
                 Turn += dt * If((Outputs And CcwRelay) = CcwRelay, 1, If((Outputs And CwRelay) = CwRelay, -1, 0))
@@ -173,11 +178,18 @@ Namespace DCMlib
             End If
         End Sub
 
-        ' The card switches a shutter off when it reaches the end switch (input bit) of the way it runs.
-        Private Sub EndSwitch(ByVal open As ULong, ByVal close As ULong, ByVal openBit As Integer, ByVal closeBit As Integer)
-            If (Outputs And open) = open Then
+        ' A shutter at an end switch (input bit) stands at 0 (closed) or Travel impulses (open). A running
+        ' shutter leaves the switch behind it and trips the one of the way it runs at the end of its
+        ' travel; the card switches it off at that switch.
+        Private Sub EndSwitch(ByVal open As ULong, ByVal close As ULong, ByVal openBit As Integer, ByVal closeBit As Integer, ByRef pos As Double, ByVal dt As Double)
+            If ((Inputs >> openBit) And 1UL) = 1UL Then pos = Travel Else If ((Inputs >> closeBit) And 1UL) = 1UL Then pos = 0
+            If open <> 0 AndAlso (Outputs And open) = open Then
+                pos = Math.Min(Travel, pos + dt)
+                Inputs = (Inputs And Not (1UL << closeBit)) Or If(pos >= Travel, 1UL << openBit, 0UL)
                 If ((Inputs >> openBit) And 1UL) = 1UL Then Outputs = Outputs And Not open
-            ElseIf (Outputs And close) = close Then
+            ElseIf close <> 0 AndAlso (Outputs And close) = close Then
+                pos = Math.Max(0, pos - dt)
+                Inputs = (Inputs And Not (1UL << openBit)) Or If(pos <= 0, 1UL << closeBit, 0UL)
                 If ((Inputs >> closeBit) And 1UL) = 1UL Then Outputs = Outputs And Not close
             End If
         End Sub

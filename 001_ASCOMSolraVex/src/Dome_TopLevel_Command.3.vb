@@ -514,12 +514,12 @@ Partial Module Dome_TopLevel_Command
 
         If Not My.Settings.Def_Use_Two_Shutters Then
             myDomeShutter_Stop_Top(1)
-            Wait_For_Shutter_State(1, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterStop)
+            Wait_For_Shutter_State(1, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterIsClose, CardIo.TShutterState.ShutterIsOpen)
         Else
             myDomeShutter_Stop_Top(1)
-            Wait_For_Shutter_State(1, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterStop)
+            Wait_For_Shutter_State(1, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterIsClose, CardIo.TShutterState.ShutterIsOpen)
             myDomeShutter_Stop_Top(2)
-            Wait_For_Shutter_State(2, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterStop)
+            Wait_For_Shutter_State(2, CardIo.TShutterState.ShutterStop, CardIo.TShutterState.ShutterIsClose, CardIo.TShutterState.ShutterIsOpen)
         End If
 
         st_Ascom_Shutter_Stop_InProgress = False

@@ -257,4 +257,32 @@ Public Class CardDriverTests
         End Select
     End Function
 
+    <Fact>
+    Public Sub Shutter_1_opens_and_closes_to_its_end_switches_and_a_stop_leaves_the_queue_free()
+        Dim Saved() As Object = Keep()
+        Dim Light As Func(Of Boolean) = Function() (CardWord("3.51") And (1UL << 5)) <> 0
+        Try
+            UseCard(TCardTypes.stMiveViaUSBCard_v21, "3.51", "3.52,3.6", {1, 2, 3, 4, 6})
+            Card.Inputs = ShutterCloseSwitch
+            WaitFor(Function() Ui(Function() Main.Label_Shutter_1_State_Txt.Text) = "Close", 10)
+            Dim Max As String = Math.Round(MySettings.Default.Def_Shutter_1_MaxOpening_Degree).ToString & "°"
+            Ui(Sub() Click(Main.Button_Shuter_1_On))
+            WaitFor(Function() Ui(Function() Main.Label_Shutter_1_State_Txt.Text = "Open" AndAlso Main.Label_Shutter_1_Position_In_Degree.Text = Max), 30)
+            Ui(Sub() Click(Main.Button_Shuter_1_Off))
+            WaitFor(Function() Ui(Function() Main.Label_Shutter_1_State_Txt.Text = "Close" AndAlso Main.Label_Shutter_1_Position_In_Degree.Text = "0°"), 30)
+            Dim Was As Boolean = Light()
+            Ui(Sub() Click(Main.Relay_Light))
+            WaitFor(Function() Light() <> Was, 5)
+
+            Ui(Sub() Click(Main.Button_Shuter_1_On))
+            WaitFor(Function() myDome.card.Shutter_1_State = TShutterState.ShutterIsOpening, 10)
+            Ui(Sub() Click(Main.Button_Shuter_1_Stop))
+            WaitFor(Function() myDome.card.Shutter_1_State = TShutterState.ShutterStop, 10)
+            Ui(Sub() Click(Main.Relay_Light))
+            WaitFor(Function() Light() = Was, 5)
+        Finally
+            Restore(Saved)
+        End Try
+    End Sub
+
 End Class

@@ -1940,7 +1940,7 @@ Namespace My
             End Set
         End Property
 
-        <UserScopedSetting(), DefaultSettingValue("0")>
+        <UserScopedSetting(), DefaultSettingValue("1")>
         Public Property Def_Shutter_1_Counter_MaxValue() As Long
             Get
                 Return CType(Me("Def_Shutter_1_Counter_MaxValue"), Long)
@@ -2000,7 +2000,7 @@ Namespace My
             End Set
         End Property
 
-        <UserScopedSetting(), DefaultSettingValue("0")>
+        <UserScopedSetting(), DefaultSettingValue("1")>
         Public Property Def_Shutter_2_Counter_MaxValue() As Long
             Get
                 Return CType(Me("Def_Shutter_2_Counter_MaxValue"), Long)
