@@ -2305,7 +2305,7 @@ Partial Class Config
         Me.Def_Weather_StationType.Location = New System.Drawing.Point(187, 20)
         Me.Def_Weather_StationType.Name = "Def_Weather_StationType"
         Me.Def_Weather_StationType.Size = New System.Drawing.Size(220, 21)
-        Me.Def_Weather_StationType.Items.AddRange(New Object() {"None", "ASCOM Observing Condition Hub", "AAG CloudWatcher", "Boltwood Cloud Sensor", "Cumulus", "Davis Vantage Pro", "Davis Ventage Vue (WeatherLink)", "EasyWeather v6.2", "EMA", "Heavy Weather", "HeavyWeather PRO WS 2800", "Sentinel Weather Station", "Sirene", "Virtual Weather Station"})
+        Me.Def_Weather_StationType.Items.AddRange(New Object() {"None", "ASCOM Observing Condition Hub", "AAG CloudWatcher", "Boltwood Cloud Sensor", "Cumulus", "Davis Vantage Pro", "Davis Ventage Vue (WeatherLink)", "EasyWeather v6.2", "EMA", "Heavy Weather", "HeavyWeather PRO WS 2800", "Sentinel Weather Station", "Sirene", "Virtual Weather Station", "Weather Display"})
         Me.Label144.Location = New System.Drawing.Point(8, 50)
         Me.Label144.Name = "Label144"
         Me.Label144.Size = New System.Drawing.Size(175, 17)

@@ -348,7 +348,7 @@ Partial Module Dome_TopLevel_Command
                 UseThisInput = My.Settings.Def_CloseShutter_Automatically_On_CloudSensorLog_Unsafe_Enable
 
                 If UseThisInput Then
-                    If Check_Timer(Timer_Bad_Weather, Period) Then
+                    If Check_Timer(Timer_CloudSensorLog, Period) Then
 
                         ' Only the exact text "Closed" counts as unsafe; any other status,
                         ' including an empty string, counts as good.
@@ -362,7 +362,7 @@ Partial Module Dome_TopLevel_Command
                             MiveViaMainForm.Label_Shutter_Emergency_Error.Text = (DriverError.Error2Txt(Error_)) + " | Period: " + CStr(Period) + " | Counter: " + CStr(Shutters_Event_Errors_Close_Shutter_Counter_Selector(Error_))
                         End If
 
-                        If Card_Inputs_Bad_State_Counter(UseThisInput, State, CMax, Counter_Bad_Weather) = True Then
+                        If Card_Inputs_Bad_State_Counter(UseThisInput, State, CMax, Counter_CloudSensorLog) = True Then
                             DriverError.ErrorNum = Error_
                             log.AddToLog(action, DomeAzCounter, DriverError.Error2Txt(Error_))
                         End If
@@ -533,7 +533,7 @@ Partial Module Dome_TopLevel_Command
 
                 counter = Counter_Bad_Weather
             Case st_Errors.Shutters_Close_On_CloudSensorLog
-                counter = Counter_Cloud_Sensor
+                counter = Counter_CloudSensorLog
             Case st_Errors.Shutters_Close_On_Cloud_Sensor
 
                 counter = Counter_Cloud_Sensor

@@ -117,6 +117,7 @@ Partial Module Dome_TopLevel_Command
     Public Timer_Low_Dome_Battery As DateTime = Now
     Public Timer_Low_Shutter_Battery As DateTime = Now
     Public Timer_Bad_Weather As DateTime = Now
+    Public Timer_CloudSensorLog As DateTime = Now
     Public Timer_Lost_USB_Connection As DateTime = Now
     Public Timer_Lost_Internet_Connection As DateTime = Now
     Public Timer_Session_Start As DateTime = Now
@@ -128,6 +129,7 @@ Partial Module Dome_TopLevel_Command
     Public Counter_Low_Dome_Battery As Integer = 0
     Public Counter_Low_Shutter_Battery As Integer = 0
     Public Counter_Bad_Weather As Integer = 0
+    Public Counter_CloudSensorLog As Integer = 0
     Public Counter_Lost_USB_Connection As Integer = 0
     Public Counter_Lost_Internet_Connection As Integer = 0
     Public Counter_Session_To_Long As Integer = 0

@@ -18,10 +18,10 @@ Partial Public Class MiveViaMain
 
 #Region "Variables"
 
-    Private Timer_Telescope_Info As DateTime = Now
-    Private Timer_Telescope_Status As DateTime = Now
-    Private Timer_Shutter_Link As DateTime = Now
-    Private Timer_InternalSensors As DateTime = Now
+    Private Timer_Telescope_Info As DateTime = Date.MinValue
+    Private Timer_Telescope_Status As DateTime = Date.MinValue
+    Private Timer_Shutter_Link As DateTime = Date.MinValue
+    Private Timer_InternalSensors As DateTime = Date.MinValue
 
     ' Database
     Public List_PowerFailure As New PointPairList

@@ -358,10 +358,10 @@ Public Class Weather
         Return lines
     End Function
     ''' <summary>
-    ''' One entry returns that entry and two return the second. With more than two, the last entry
-    ''' is skipped and the one before it is returned, because Get_Log_File leaves the trailing NUL
-    ''' as a separate entry after a final CRLF. An empty list gives "", so the callers' token
-    ''' indexing throws and is caught by the read routine's Try.
+    ''' One entry returns that entry, and two the second unless it is the NUL after a one-line file.
+    ''' With more than two, the last entry is skipped and the one before it is returned, because
+    ''' Get_Log_File leaves the trailing NUL as a separate entry after a final CRLF. An empty list
+    ''' gives "", so the callers' token indexing throws and is caught by the read routine's Try.
     ''' </summary>
     Private Function Get_Log_LastLine(lines As List(Of String)) As String
 
@@ -372,7 +372,7 @@ Public Class Weather
 
         'Return the last line
         If lines.Count = 2 Then
-            Return lines(1).Trim
+            Return If(lines(1).Trim(Chr(0)) = "", lines(0), lines(1)).Trim
         End If
 
         'Return the last line
@@ -1127,8 +1127,9 @@ Public Class Weather
     End Sub
     ''' <summary>
     ''' Runs after every read attempt, including one that failed part way, so the averages still get
-    ''' a sample from whatever values are current. The units are then set to Celsius and km/h. This
-    ''' keeps the labels matching the stored values and stops a later call with no new reading from
+    ''' a sample from whatever values are current; a failed read has set the units to Celsius and
+    ''' km/h, so nothing is converted. The units are then set to Celsius and km/h. This keeps the
+    ''' labels matching the stored values and stops a later call with no new reading from
     ''' converting twice. Humidity, pressure and rain are stored as read.
     ''' </summary>
     Private Sub Units_Conversion_And_Wind_Average()
@@ -1220,7 +1221,8 @@ Public Class Weather
 
         Catch ex As Exception
             ' A parse or I/O failure in any reader lands here. Fields already assigned keep their
-            ' new values and the rest keep the previous reading.
+            ' new values and the rest keep the previous reading, none of them converted again.
+            s_Wind_Speed_Units = TSpeed_Units.kmh : s_Temperature_Units = TDegree_Units.celsius
             MyMessageWindow("There is a problem with weather station connection", 3, "Weather station configuration")
         End Try
 
@@ -1275,6 +1277,7 @@ Public Class Weather
             'ASCOM OBSERVING CONDITION HUB
             _Weather_Station_ASCOM_OCH(s_Station_Type, s_Date_In_Log_Cloud_Sensor)
         Catch ex As Exception
+            s_Wind_Speed_Units = TSpeed_Units.kmh : s_Temperature_Units = TDegree_Units.celsius
             MyMessageWindow("There is a problem with Cloud Sensor station connection", 3, "Cloud Sensor station configuration")
 
         End Try

@@ -628,4 +628,12 @@ Public Class ConfigTests
     End Function
 #End Region
 
+    <Fact>
+    Public Sub Weather_Display_is_picked_from_the_station_list_and_saved()
+        Dim Cfg As Config = OpenConfig()
+        Ui(Sub() Cfg.Def_Weather_StationType.SelectedIndex = Cfg.Def_Weather_StationType.Items.IndexOf("Weather Display"))
+        ClickAndAnswer(Cfg, Cfg.ButtonSaveSettings, "Do You want Save Settings?", "OK")
+        Assert.Equal("Weather Display", MySettings.Default.Def_Weather_StationType)
+    End Sub
+
 End Class

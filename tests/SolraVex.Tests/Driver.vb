@@ -43,6 +43,8 @@ Public Module Driver
         UiThread.Start()
         Created.WaitOne()
         WaitFor(Function() myDome.MiveViaMainForm.loaded, 60)
+        ' The first pass reads the card's sensors at once: waited for, so that it draws no input a test has set.
+        WaitFor(Function() myDome.MiveViaMainForm.List_PowerFailure.Count > 0, 120)
     End Sub
 
     ''' <summary>Runs an action on the window's thread, as a click does.</summary>

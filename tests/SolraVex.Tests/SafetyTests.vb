@@ -252,4 +252,45 @@ Public Class SafetyTests
         Assert.Equal("0/0/0/5004/0/0", Seen)
     End Sub
 
+    <Fact>
+    Public Sub Cloud_sensor_log_rule_trips_while_the_bad_weather_rule_is_on_too()
+        Dim s = MySettings.Default
+        Dim Seen As String = ""
+        Run(Sub()
+                ' The AAG log's switch is closed; its cloud and rain make bad weather wait out a count of 5 meanwhile.
+                s.Def_Weather_CloudSensor_Type = "AAG CloudWatcher" : s.Def_Weather_Current_Sky_Condition_Log_Filename = DataFile("AAG_CloudWatcher.csv")
+                s.Def_CloseShutter_Automatically_Bad_Weather_CMax = 5 : s.Def_CloseShutter_Automatically_Bad_Weather_Period = 1
+                s.Def_CloseShutter_Automatically_On_CloudSensorLog_Unsafe_CMax = 1 : s.Def_CloseShutter_Automatically_On_CloudSensorLog_Unsafe_Period = 1
+                s.Def_CloseShutter_Automatically_Bad_Weather_Enable = True : s.Def_CloseShutter_Automatically_On_CloudSensorLog_Unsafe_Enable = True
+                Seen = Ui(Function()
+                              myDome.m_Weather = New Weather
+                              myDome.m_Weather.Read_CloudSensorStatus()
+                              ' Two passes of both rules in the order the program checks them, each a period apart.
+                              Dim Pass = Function()
+                                             Threading.Thread.Sleep(1100)
+                                             Card_Inputs_Shutter_Close_selector(TAction.Info_Close_Shutter_On_Bad_Weather)
+                                             Card_Inputs_Shutter_Close_selector(TAction.Info_Close_Shutter_On_CloudSensorLog)
+                                             Dim Tripped As Integer = myDome.DriverError.ErrorNum
+                                             myDome.DriverError.ErrorNum = 0
+                                             Return Tripped
+                                         End Function
+                              Return Pass() & "/" & Pass()
+                          End Function)
+            End Sub)
+        Assert.Equal("0/5011", Seen)
+    End Sub
+
+    <Fact>
+    Public Sub The_first_pass_reads_the_card_sensors_at_once()
+        Dim Dummy = Main
+        Dim Lines = Function(Log As String) {IO.Path.Combine(IO.Path.GetDirectoryName(Log), "Old_" & IO.Path.GetFileName(Log)), Log}.Where(Function(f) IO.File.Exists(f)).SelectMany(Function(f) IO.File.ReadAllLines(f))
+        Dim Stamp = Function(l As String) Date.ParseExact(l.Replace("-", "/"), "yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        Dim Since As String = Format(Process.GetCurrentProcess().StartTime, "yyyy/MM/dd HH:mm:ss")
+        Dim Start As Date = Stamp(Lines(MyLog.m_LogFilename_Program).Last(Function(l) String.CompareOrdinal(l, Since) >= 0 AndAlso l.Contains("; -Driver Start- ")).Substring(0, 19))
+        Dim SensorLog As String = myDome.log.GetLogFileName("c:\MiveVia\MiveViaUSBCard_InternalSensors_Log.txt", "MiveViaUSBCard_InternalSensors_Log.txt")
+        Dim FirstRead As Date = Lines(SensorLog).Select(Function(l) Stamp(l.Substring(11, 19))).First(Function(d) d >= Start)
+        ' Well inside the 60 s read interval, so the close rules count on read inputs, not on the unread defaults.
+        Assert.InRange((FirstRead - Start).TotalSeconds, 0, 30)
+    End Sub
+
 End Class

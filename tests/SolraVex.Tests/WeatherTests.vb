@@ -357,4 +357,44 @@ Public Class WeatherTests
         End Sub
     End Class
 
+    <Fact>
+    Public Sub A_one_line_Boltwood_log_is_read()
+        Dim Log As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(Log, IO.File.ReadAllLines(DataFile("Boltwood.txt")).Last & vbCrLf)
+        Try
+            Dim Shown = WithSources("None", "", "Boltwood Cloud Sensor", Log, "None", "",
+                                    Function()
+                                        Dim w As New Weather
+                                        w.Read_CloudSensorStatus()
+                                        Return w.CloudSensorData_Txt & " | " & w.CloudSensorClearCloudy_Txt
+                                    End Function)
+            Assert.Equal("2024-06-15 22:30:00.00 | Clear", Shown)
+        Finally
+            IO.File.Delete(Log)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A_line_cut_short_keeps_the_wind_of_the_last_good_line()
+        Dim Log As String = IO.Path.GetTempFileName()
+        Dim Lines As String() = IO.File.ReadAllLines(DataFile("EasyWeather.dat"))
+        Try
+            Dim Seen = WithSources("EasyWeather v6.2", Log, "None", "", "None", "",
+                                   Function()
+                                       Dim w As New Weather
+                                       Dim l As New List(Of String)
+                                       For Each Last In {Lines(1), "1,30,45458.93750", "1,30,45458.93750"}
+                                           IO.File.WriteAllText(Log, Lines(0) & vbCrLf & Last & vbCrLf)
+                                           w.Read_WeatherStationStatus()
+                                           l.Add(w.HW_WindSpeed_Average_txt)
+                                       Next
+                                       Return String.Join(", ", l)
+                                   End Function)
+            ' 2.5 m/s is 9 km/h; each cut line gives the error window and no new wind.
+            Assert.Equal("9 km/h, 9 km/h, 9 km/h", Seen)
+        Finally
+            IO.File.Delete(Log)
+        End Try
+    End Sub
+
 End Class
