@@ -1127,17 +1127,17 @@ Public Class Weather
     End Sub
     ''' <summary>
     ''' Runs after every read attempt, including one that failed part way, so the averages still get
-    ''' a sample from whatever values are current; a failed read has set the units to Celsius and
-    ''' km/h, so nothing is converted. The units are then set to Celsius and km/h. This keeps the
-    ''' labels matching the stored values and stops a later call with no new reading from
-    ''' converting twice. Humidity, pressure and rain are stored as read.
+    ''' a sample from whatever values are current. The units are then set to Celsius and km/h. This
+    ''' keeps the labels matching the stored values and stops a later call with no new reading from
+    ''' converting twice. After a failed read, a value still as Kept holds it is not converted again.
+    ''' Humidity, pressure and rain are stored as read.
     ''' </summary>
-    Private Sub Units_Conversion_And_Wind_Average()
+    Private Sub Units_Conversion_And_Wind_Average(Optional Kept As String() = Nothing)
         ' Convert to Celsius and km/h
-        s_Wind_Speed_Current_Value_In_Log = CStr(Convert_Wind_Speed_To_kmh(My_CDbl(s_Wind_Speed_Current_Value_In_Log), s_Wind_Speed_Units))
-        s_InDoor_Temperature_Current_Value_In_Log = CStr(Convert_Temperature_To_Celsius(My_CDbl(s_InDoor_Temperature_Current_Value_In_Log), s_Temperature_Units))
-        s_OutDoor_Temperature_Current_Value_In_Log = CStr(Convert_Temperature_To_Celsius(My_CDbl(s_OutDoor_Temperature_Current_Value_In_Log), s_Temperature_Units))
-        s_DevPoint_Value_In_Log = CStr(Convert_Temperature_To_Celsius(My_CDbl(s_DevPoint_Value_In_Log), s_Temperature_Units))
+        If Kept Is Nothing OrElse s_Wind_Speed_Current_Value_In_Log <> Kept(0) Then s_Wind_Speed_Current_Value_In_Log = CStr(Convert_Wind_Speed_To_kmh(My_CDbl(s_Wind_Speed_Current_Value_In_Log), s_Wind_Speed_Units))
+        If Kept Is Nothing OrElse s_InDoor_Temperature_Current_Value_In_Log <> Kept(1) Then s_InDoor_Temperature_Current_Value_In_Log = CStr(Convert_Temperature_To_Celsius(My_CDbl(s_InDoor_Temperature_Current_Value_In_Log), s_Temperature_Units))
+        If Kept Is Nothing OrElse s_OutDoor_Temperature_Current_Value_In_Log <> Kept(2) Then s_OutDoor_Temperature_Current_Value_In_Log = CStr(Convert_Temperature_To_Celsius(My_CDbl(s_OutDoor_Temperature_Current_Value_In_Log), s_Temperature_Units))
+        If Kept Is Nothing OrElse s_DevPoint_Value_In_Log <> Kept(3) Then s_DevPoint_Value_In_Log = CStr(Convert_Temperature_To_Celsius(My_CDbl(s_DevPoint_Value_In_Log), s_Temperature_Units))
         s_Temperature_Units = TDegree_Units.celsius
         s_Wind_Speed_Units = TSpeed_Units.kmh
 
@@ -1171,6 +1171,8 @@ Public Class Weather
         ' Blocks a second call while a read is running, for example from a timer tick. The flag is
         ' cleared only after conversion and averaging finish.
         s_WeatherStatusReadInProgress = True
+        ' The values as converted so far: a read that fails part way converts only what it stored.
+        Dim Kept As String() = {s_Wind_Speed_Current_Value_In_Log, s_InDoor_Temperature_Current_Value_In_Log, s_OutDoor_Temperature_Current_Value_In_Log, s_DevPoint_Value_In_Log}
         Try
             '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             '''''''''''''''''''''''''''''''''''WEATHER STATION'''''''''''''''''''''''''''''''''''''''
@@ -1218,16 +1220,15 @@ Public Class Weather
 
             'Virtual Weather Station
             _Weather_Station_Virtual_Weather_Station(s_Station_Type, s_Log_FileName, s_Date_In_Log_Weather_Station)
-
+            Kept = Nothing
         Catch ex As Exception
             ' A parse or I/O failure in any reader lands here. Fields already assigned keep their
-            ' new values and the rest keep the previous reading, none of them converted again.
-            s_Wind_Speed_Units = TSpeed_Units.kmh : s_Temperature_Units = TDegree_Units.celsius
+            ' new values and the rest keep the previous reading.
             MyMessageWindow("There is a problem with weather station connection", 3, "Weather station configuration")
         End Try
 
         'Wind Speed and direction Average
-        Units_Conversion_And_Wind_Average()
+        Units_Conversion_And_Wind_Average(Kept)
 
         'EndOfWeatherStation
         s_WeatherStatusReadInProgress = False
@@ -1255,6 +1256,8 @@ Public Class Weather
             Exit Sub
         End If
         s_CloudSensorStatusReadingInProgress = True
+        ' The values as converted so far: a read that fails part way converts only what it stored.
+        Dim Kept As String() = {s_Wind_Speed_Current_Value_In_Log, s_InDoor_Temperature_Current_Value_In_Log, s_OutDoor_Temperature_Current_Value_In_Log, s_DevPoint_Value_In_Log}
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         '''''''''''''''''''''''''''''''''''CLOUD SENSOR''''''''''''''''''''''''''''''''''''''''''
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -1276,14 +1279,14 @@ Public Class Weather
 
             'ASCOM OBSERVING CONDITION HUB
             _Weather_Station_ASCOM_OCH(s_Station_Type, s_Date_In_Log_Cloud_Sensor)
+            Kept = Nothing
         Catch ex As Exception
-            s_Wind_Speed_Units = TSpeed_Units.kmh : s_Temperature_Units = TDegree_Units.celsius
             MyMessageWindow("There is a problem with Cloud Sensor station connection", 3, "Cloud Sensor station configuration")
 
         End Try
 
         'Wind Speed and direction Average
-        Units_Conversion_And_Wind_Average()
+        Units_Conversion_And_Wind_Average(Kept)
 
         s_CloudSensorStatusReadingInProgress = False
     End Sub
