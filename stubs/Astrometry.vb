@@ -18,12 +18,6 @@ Namespace ASCOM.Astrometry
 
 End Namespace
 
-' Imported by the driver with no member used.
-Namespace ASCOM.Astrometry.Transform
-    Public Module Transform
-    End Module
-End Namespace
-
 Namespace ASCOM.Astrometry.NOVASCOM
 
     Public Class Site

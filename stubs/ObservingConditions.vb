@@ -1,6 +1,6 @@
 ' Stand-in for the ASCOM Observing Conditions simulator (ASCOM.Simulator.ObservingConditions), used
 ' early-bound by Weather.vb. Its readings are its state: the values of its Profile entry, read when it
-' is connected (registered with a clear, calm night on first use).
+' is connected (registered with no readings on first use; a reading not written there throws).
 Imports ASCOM.Utilities
 
 Namespace ASCOM.Simulator
@@ -19,13 +19,7 @@ Namespace ASCOM.Simulator
                     Exit Property
                 End If
                 Dim prof As New Profile With {.DeviceType = "ObservingConditions"}
-                If Not prof.IsRegistered(ProgId) Then
-                    prof.Register(ProgId, "Simulator ObservingConditions")
-                    For Each kv In {"CloudCover=10", "DewPoint=2.6", "Humidity=60", "Pressure=1013", "RainRate=0", "SkyBrightness=0",
-                                    "SkyQuality=20.5", "Temperature=10", "WindDirection=180", "WindSpeed=2"}
-                        prof.WriteValue(ProgId, kv.Split("="c)(0), kv.Split("="c)(1))
-                    Next
-                End If
+                If Not prof.IsRegistered(ProgId) Then prof.Register(ProgId, "Simulator ObservingConditions")
                 mReadings = prof.Values(ProgId)
             End Set
         End Property

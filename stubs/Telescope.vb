@@ -15,7 +15,7 @@ Namespace ASCOM.Simulator
         Private Const SlewRate As Double = 6 ' °/s per axis, for the asynchronous slews
 
         ' One mount, whichever driver object is used.
-        Private Shared sConnected, sTracking, sAtPark, sAtHome As Boolean
+        Private Shared sConnected, sTracking, sAtPark As Boolean
         Private Shared sRa, sDec As Double          ' position at sRefTime (h, °)
         Private Shared sRefTime As Date             ' on the mount's clock
         Private Shared sRaRate, sDecRate As Double  ' s of RA per sidereal s, arcsec per s
@@ -80,7 +80,6 @@ Namespace ASCOM.Simulator
             sRa = SkyMath.Range(ra, 24)
             sDec = dec
             sRefTime = ClockNow()
-            sAtHome = False
             sAtPark = False
         End Sub
 
@@ -111,23 +110,6 @@ Namespace ASCOM.Simulator
                 sConnected = value
             End Set
         End Property
-
-        Public ReadOnly Property Name As String
-            Get
-                Return "Simulator Telescope"
-            End Get
-        End Property
-
-        Public ReadOnly Property Description As String
-            Get
-                Return "In-memory telescope simulator"
-            End Get
-        End Property
-
-        Public Sub SetupDialog()
-            MsgBox(Description & vbCrLf & "Site latitude: " & sLatitude & vbCrLf & "Site longitude: " & sLongitude & vbCrLf & "Site elevation: " & sElevation & " m" & vbCrLf &
-                   "RA: " & RightAscension.ToString("0.0000") & " h  Dec: " & Declination.ToString("0.000") & "°", MsgBoxStyle.Information, Name)
-        End Sub
 
         Public Property SiteLatitude As Double
             Get
@@ -284,16 +266,9 @@ Namespace ASCOM.Simulator
             sAtPark = False
         End Sub
 
-        Public ReadOnly Property AtHome As Boolean
-            Get
-                Return sAtHome
-            End Get
-        End Property
-
         ' Home: on the meridian, at the celestial equator.
         Public Sub FindHome()
             MoveTo(SiderealTime, 0, False)
-            sAtHome = True
         End Sub
 
     End Class

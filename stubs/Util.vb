@@ -66,28 +66,5 @@ Namespace ASCOM.Utilities
         End Property
     End Class
 
-    ' Imported by the driver with no member used.
-    Public Module TraceLogger
-    End Module
-    Public Module Serial
-    End Module
-    Public Module GlobalState
-    End Module
-    Public Module Dump_Classes
-    End Module
-
 End Namespace
 
-' Imported by the driver with no member used.
-Namespace ASCOM.OCH
-    Public Module OCH
-    End Module
-End Namespace
-Namespace ASCOM.Controls
-    Public Module Controls
-    End Module
-End Namespace
-Namespace ASCOM.Attributes
-    Public Module Attributes
-    End Module
-End Namespace

@@ -242,8 +242,7 @@ Partial Module Dome_TopLevel_Command
             ' I am sure that the telescope was put in park before this command is called
             ' so I can disconnect the relay that actually disconnect the power
             myDome.Global_Telescope.Connect = False
-            ' Dropping the reference means the next Global_Telescope_Connect builds a fresh object
-            ' through Global_Telescope_Init.
+            ' Dropping the reference means the next Global_Telescope_Connect builds a fresh object.
             myDome.Global_Telescope = Nothing
         End If
 

@@ -180,7 +180,7 @@ Public Class TelescopeTests
         PointScope(30, 75)
         Click(Main.ButtonTelescopeHome)
         ' Home is on the meridian at the equator: altitude 90 - 50 (the site latitude), azimuth 180.
-        WaitFor(Function() Math.Abs(myDome.Global_Telescope.Alt - 40) < 0.01 AndAlso Math.Abs(myDome.Global_Telescope.Az - 180) < 0.01 AndAlso Scope.AtHome, 40)
+        WaitFor(Function() Math.Abs(myDome.Global_Telescope.Alt - 40) < 0.01 AndAlso Math.Abs(myDome.Global_Telescope.Az - 180) < 0.01 AndAlso myDome.Global_Telescope.ObjectInfo = "Home", 40)
         Click(Main.ButtonTelescopePark)
         WaitFor(Function() Ui(Function() Main.ButtonTelescopePark.Text = "UnPark" AndAlso Main.Telescope_Status.Text = "Parked") AndAlso Scope.AtPark, 40)
         Click(Main.ButtonTelescopePark)
@@ -226,7 +226,8 @@ Public Class TelescopeTests
                                     Dim Until As Date = Now.AddSeconds(150)
                                     Do Until Seen.Contains("disconnected") OrElse Now > Until
                                         Note("connected", Scope.Connected)
-                                        Note("home", Scope.AtHome)
+                                        Dim T As Class_Telescope = myDome.Global_Telescope
+                                        Note("home", T IsNot Nothing AndAlso T.ObjectInfo = "Home")
                                         Note("parked", Scope.AtPark)
                                         Note("unparked", Seen.Contains("parked") AndAlso Not Scope.AtPark)
                                         Note("disconnected", Seen.Contains("unparked") AndAlso Not Scope.Connected)
