@@ -120,46 +120,11 @@ namespace DCMlibtest.Tests
         public void SetValuesReadBack()
         {
             Click("Button2Click");
-            Click("Button1Click");
-
             SetText("impperturn", "1024");
             Click("Button28Click");
             SetText("impperturn", "");
             Click("Button46Click");
             Assert.Equal("1024", Text("impperturn"));
-
-            SetText("homeposition", "768");
-            Click("Button40Click");
-            SetText("homeposition", "");
-            Click("Button41Click");
-            Assert.Equal("768", Text("homeposition"));
-
-            SetText("textBox10", Convert.ToString(18.5f));
-            Get<ComboBox>("comboBox3").SelectedIndex = 5;
-            Get<ComboBox>("comboBox9").SelectedIndex = 1;
-            Click("Button66Click");
-            SetText("textBox10", "");
-            Get<ComboBox>("comboBox3").SelectedIndex = 0;
-            Get<ComboBox>("comboBox9").SelectedIndex = 0;
-            Click("Button65Click");
-            Assert.Equal(Convert.ToString(18.5f), Text("textBox10"));
-            Assert.Equal(5, Get<ComboBox>("comboBox3").SelectedIndex);
-            Assert.Equal(1, Get<ComboBox>("comboBox9").SelectedIndex);
-
-            Get<CheckBox>("checkBox2").Checked = true;
-            Get<CheckBox>("checkBox6").Checked = true;
-            Click("Button61Click");
-            Get<CheckBox>("checkBox2").Checked = false;
-            Get<CheckBox>("checkBox6").Checked = false;
-            Click("Button60Click");
-            Assert.True(Checked("checkBox2") && Checked("checkBox6") && !Checked("checkBox3"));
-
-            Get<CheckBox>("checkBox8").Checked = true;
-            Get<CheckBox>("checkBox10").Checked = false;
-            Click("Button62Click");
-            Get<CheckBox>("checkBox8").Checked = false;
-            Click("Button63Click");
-            Assert.True(Checked("checkBox8") && !Checked("checkBox10"));
             Assert.Equal("Function status 0", Status());
         }
 

@@ -229,15 +229,6 @@ Public Class CardDriverTests
         UseCard(TCardTypes.stMiveViaUSBCard_Simulator, Nothing, Nothing, Nothing)
     End Sub
 
-    Private Shared Sub Raise(ByVal Target As Control, ByVal Method As String, ByVal Args As EventArgs)
-        GetType(Control).GetMethod(Method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Target, {Args})
-    End Sub
-
-    ''' <summary>A click, as the mouse gives it, also on a control of a tab page not shown.</summary>
-    Private Shared Sub Click(ByVal Target As Control)
-        Raise(Target, "OnClick", EventArgs.Empty)
-    End Sub
-
     ''' <summary>The stand-in card's state word and azimuth counter, read through the card's own library.</summary>
     Private Shared Function CardWord(ByVal Library As String) As ULong
         Dim Err As UInteger

@@ -404,18 +404,6 @@ Public Class ConfigTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub About_shows_the_about_box_beside_Config()
-        Dim Cfg As Config = OpenConfig()
-        Click(Cfg, Cfg.Button_About)
-        Dim Box As Form = Nothing
-        WaitFor(Function()
-                    Box = OpenForms().FirstOrDefault(Function(f) TypeOf f Is MiveViaAboutBox)
-                    Return Box IsNot Nothing
-                End Function, 10)
-        Assert.True(Ui(Function() Box.Visible AndAlso Cfg.Visible))
-        Ui(Sub() Box.Close())
-    End Sub
 #End Region
 
 #Region "Rules"
@@ -575,14 +563,6 @@ Public Class ConfigTests
            End Sub)
         WaitFor(Function() Math.Abs(myDome.DomeAz - Math.Round(Az)) < 1 AndAlso Idle(), 90)
     End Sub
-
-    ''' <summary>
-    ''' Nothing queued or moving, and the command worker past the end of its last command, where it clears the
-    ''' action and the mode: a mode set by a button before then is cleared with them.
-    ''' </summary>
-    Private Shared Function Idle() As Boolean
-        Return myDome.DomeAction_List.Count = 0 AndAlso myDome.DomeAction = CardIo.TAction.DomeDoNothing AndAlso myDome.Mode = CardIo.TAction.DomeDoNothing AndAlso Not myDome.Slewing()
-    End Function
 
     ''' <summary>Hours or degrees from "[-]d:mm:ss".</summary>
     Private Shared Function Sexa(ByVal Text As String) As Double

@@ -25,16 +25,21 @@ Public Module Driver
 
     Private Sub Start()
         m_Started = True
+        MySettings.Default.Def_Driver_First_Run = False
+        MySettings.Default.Def_Card_Name = "Simulator"
+        StartWindow()
+    End Sub
+
+    ''' <summary>Makes a new main window on its own STA thread and runs Server.Main there, as the driver starts.</summary>
+    Public Sub StartWindow()
         Dim Created As New ManualResetEvent(False)
         Dim UiThread As New Thread(Sub()
                                        ' Mono posts the workers' progress through one static control, made by whichever
                                        ' thread touched WinForms first; under the test runner that is not this one.
                                        Dim Poster As New Control
                                        Poster.CreateControl()
-                                       GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, Poster)
-                                       MySettings.Default.Def_Driver_First_Run = False
-                                       MySettings.Default.Def_Card_Name = "Simulator"
-                                       Dim f As MiveViaMain = myDome.MiveViaMainForm
+                                       GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Poster)
+                                       If myDome.MiveViaMainForm.IsDisposed Then myDome.MiveViaMainForm = New MiveViaMain
                                        Created.Set()
                                        Server.Main()
                                    End Sub)
@@ -117,5 +122,50 @@ Public Module Driver
             Return New Form() {}
         End Try
     End Function
+
+    ''' <summary>A sample file of Data/Weather.</summary>
+    Public Function DataFile(ByVal Name As String) As String
+        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Weather", Name)
+    End Function
+
+    ''' <summary>The Simulator card draws its inputs at random on each read: reads one until it shows the wanted state.</summary>
+    Public Sub ReadUntil(ByVal Input As Func(Of CheckState), ByVal Wanted As CheckState)
+        For i = 1 To 500
+            If Input() = Wanted Then Exit Sub
+        Next
+        Throw New TimeoutException("card input never read " & Wanted.ToString)
+    End Sub
+
+    ''' <summary>Dry rain and cloud inputs, and a shutter link the shutter moves wait for (also drawn at random).</summary>
+    Public Sub CardInputsDry()
+        ReadUntil(Function() myDome.card.Input_RainSensor_Read, CheckState.Unchecked)
+        ReadUntil(Function() myDome.card.Input_CloudSensor_Read, CheckState.Unchecked)
+        ReadUntil(Function() If(myDome.card.Multimeter_LinkStrength_Read >= MySettings.Default.Def_Shutter_Link_Minimal_Value, CheckState.Checked, CheckState.Unchecked), CheckState.Checked)
+    End Sub
+
+    ''' <summary>
+    ''' Nothing queued or moving, and the command worker past the end of its last command, where it clears the
+    ''' action and the mode: a mode set by a button before then is cleared with them.
+    ''' </summary>
+    Public Function Idle() As Boolean
+        Return myDome.DomeAction_List.Count = 0 AndAlso myDome.DomeAction = CardIo.TAction.DomeDoNothing AndAlso myDome.Mode = CardIo.TAction.DomeDoNothing AndAlso Not myDome.Slewing()
+    End Function
+
+    ''' <summary>Degrees between two azimuths, the short way round.</summary>
+    Public Function AngleOff(ByVal a As Double, ByVal b As Double) As Double
+        Return Math.Abs(((a - b) Mod 360 + 540) Mod 360 - 180)
+    End Function
+
+    ''' <summary>
+    ''' Raises a protected On... method of a control or menu item on the window's thread, as the mouse does:
+    ''' OnMouseDown/OnMouseUp for a held button, OnClick for a button, a box or an icon, also on a tab page not shown.
+    ''' </summary>
+    Public Sub Raise(ByVal Target As Object, ByVal Method As String, ByVal Args As EventArgs)
+        Ui(Sub() Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, New Type() {Args.GetType()}, Nothing).Invoke(Target, New Object() {Args}))
+    End Sub
+
+    Public Sub Click(ByVal Target As Control)
+        Raise(Target, "OnClick", EventArgs.Empty)
+    End Sub
 
 End Module

@@ -6,10 +6,6 @@ Imports ASCOM.SolraVex.CardIo
 ''' </summary>
 Public Class HeatTests
 
-    Private Shared Function DataFile(ByVal Name As String) As String
-        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Weather", Name)
-    End Function
-
     ''' <summary>Queues a light switch behind whatever the rule queued and waits for it, so the fan shows the rule's result.</summary>
     Private Shared Function FanAfter(ByVal Rule As Action) As CheckState
         Ui(Sub()

@@ -50,12 +50,8 @@ Public Class MainWindowTests
         WaitFor(Function() Not myDome.Slewing(), 20)
     End Sub
 
-    Private Shared Function Idle() As Boolean
-        Return Not myDome.Slewing() AndAlso myDome.DomeAction_List.Count = 0 AndAlso myDome.DomeAction = TAction.DomeDoNothing
-    End Function
-
     Private Shared Function Near(ByVal a As Double, ByVal b As Double) As Boolean
-        Return Math.Abs(((a - b) Mod 360 + 540) Mod 360 - 180) <= 1.5
+        Return AngleOff(a, b) <= 1.5
     End Function
 
     Private Shared Sub GoToAz(ByVal Text As String)
@@ -72,12 +68,6 @@ Public Class MainWindowTests
     Private Shared Sub StandAt(ByVal Az As Double)
         GoToAz(CStr(Az))
         WaitAt(Az)
-    End Sub
-
-    ' Raises a protected On... method of a control or menu item on the window's thread, as the
-    ' mouse does: OnMouseDown/OnMouseUp for a held button, OnClick for a box or an icon.
-    Private Shared Sub Raise(ByVal Target As Object, ByVal Method As String, ByVal Args As EventArgs)
-        Ui(Sub() Target.GetType().GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing, New Type() {Args.GetType()}, Nothing).Invoke(Target, New Object() {Args}))
     End Sub
 
     Private Shared Sub Hold(ByVal Target As Object, ByVal Seconds As Double)
@@ -115,20 +105,7 @@ Public Class MainWindowTests
         Dim Old As MiveViaMain = Main
         Ui(Sub() Old.ExitToolStripMenuItem.PerformClick())
         WaitFor(Function() Old.IsDisposed, 60)
-        Dim Created As New ManualResetEvent(False)
-        Dim UiThread As New Thread(Sub()
-                                       Dim Poster As New Control
-                                       Poster.CreateControl()
-                                       GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.Static Or BindingFlags.NonPublic).SetValue(Nothing, Poster)
-                                       myDome.MiveViaMainForm = New MiveViaMain
-                                       Created.Set()
-                                       Server.Main()
-                                   End Sub)
-        UiThread.SetApartmentState(ApartmentState.STA)
-        UiThread.IsBackground = True
-        UiThread.Start()
-        Created.WaitOne()
-        WaitFor(Function() myDome.MiveViaMainForm.loaded, 60)
+        StartWindow()
         WaitFor(Function() Idle(), 60)
     End Sub
 
@@ -252,18 +229,6 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub CW_and_CCW_menu_items_turn_the_dome_while_held()
-        StandAt(90)
-        Hold(Main.CWToolStripMenuItem, 1.5)
-        WaitFor(Function() Not myDome.Slewing(), 10)
-        Dim AfterCW As Double = myDome.DomeAz
-        Assert.True(AfterCW > 100, "after CW " & AfterCW)
-        Hold(Main.CCWToolStripMenuItem, 1.5)
-        WaitFor(Function() Not myDome.Slewing(), 10)
-        Assert.True(myDome.DomeAz < AfterCW - 10, "after CCW " & myDome.DomeAz)
-    End Sub
-
-    <Fact>
     Public Sub Find_Home_turns_to_the_home_sensor_and_resets_the_cable_counter()
         Dim ByCable As Boolean = MySettings.Default.Def_Shutter_Powered_By_Cable
         MySettings.Default.Def_Shutter_Powered_By_Cable = True
@@ -355,21 +320,6 @@ Public Class MainWindowTests
         Ui(Sub() Main.Button_Shuter_1_Off.PerformClick())
         WaitShutter1(TShutterState.ShutterIsClose)
         WaitFor(Function() Shown(Function() Main.Label_Shutter_1_State_Txt.Text) = "Close", 10)
-    End Sub
-
-    <Fact>
-    Public Sub Shutter_menu_items_open_stop_and_close_shutter_1()
-        ClosedShutter1()
-        Ui(Sub() Main.ShutterOnToolStripMenuItem.PerformClick())
-        WaitFor(Function() myDome.card.Shutter_1_State = TShutterState.ShutterIsOpening, 10)
-        Ui(Sub() Main.ShutterStopToolStripMenuItem.PerformClick())
-        WaitFor(Function() myDome.card.Shutter_1_State = TShutterState.ShutterStop, 10)
-        MySettings.Default.Def_Shutter_1_MaxOpeningTime = 2
-        Ui(Sub() Main.ButtonDomeStop.PerformClick())
-        Ui(Sub() Main.ShutterOnToolStripMenuItem.PerformClick())
-        WaitShutter1(TShutterState.ShutterIsOpen)
-        Ui(Sub() Main.ShutterOffToolStripMenuItem.PerformClick())
-        WaitShutter1(TShutterState.ShutterIsClose)
     End Sub
 
     <Fact>

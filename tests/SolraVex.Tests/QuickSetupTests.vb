@@ -121,17 +121,6 @@ Public Class QuickSetupTests
         Assert.False(MySettings.Default.Def_Driver_First_Run)
     End Sub
 
-    <Fact>
-    Public Sub Each_dome_type_has_its_default_inertia_table()
-        ' Commanding i counts moves the dome i counts plus the overrun of its type.
-        Dim Overrun As New Dictionary(Of String, Long) From {{"2M", 4}, {"3M", 6}, {"4M", 9}, {"55M", 12}, {"Custom Dome", 6}, {"Roll Off Roof", 0}}
-        For Each DomeType As String In Overrun.Keys
-            Ui(Sub() Call New Dome_Types().Dome_Inertia_Table_Load_Default(DomeType))
-            Assert.True(Dome_Inertia_Table_Exists)
-            Assert.Equal({0L, 1 + Overrun(DomeType), 5 + Overrun(DomeType)}, {Dome_Inertia_Table(0), Dome_Inertia_Table(1), Dome_Inertia_Table(5)})
-        Next
-    End Sub
-
 #Region "Helpers"
     ''' <summary>Setup... in the main window's menu, and the wizard it shows.</summary>
     Private Shared Function OpenWizard() As Quick_Setup

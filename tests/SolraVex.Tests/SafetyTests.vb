@@ -7,31 +7,12 @@ Imports ASCOM.SolraVex.Dome_TopLevel_Command
 ''' </summary>
 Public Class SafetyTests
 
-    Private Shared Function DataFile(ByVal Name As String) As String
-        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Weather", Name)
-    End Function
-
     ''' <summary>The scripts folder, named in full: Mono maps the backslash the driver adds only in a full path.</summary>
     Private Shared ReadOnly Scripts As String = IO.Path.Combine(My.Computer.FileSystem.CurrentDirectory, "Scripts")
 
     Private Shared Function Script(ByVal Name As String) As String
         Return IO.Path.Combine(Scripts, Name & ".txt")
     End Function
-
-    ''' <summary>The Simulator card draws its inputs at random on each read: reads one until it shows the wanted state.</summary>
-    Private Shared Sub ReadUntil(ByVal Input As Func(Of CheckState), ByVal Wanted As CheckState)
-        For i = 1 To 500
-            If Input() = Wanted Then Exit Sub
-        Next
-        Throw New TimeoutException("card input never read " & Wanted.ToString)
-    End Sub
-
-    ''' <summary>Dry rain and cloud inputs, and a shutter link the shutter moves wait for (also drawn at random).</summary>
-    Private Shared Sub CardInputsDry()
-        ReadUntil(Function() myDome.card.Input_RainSensor_Read, CheckState.Unchecked)
-        ReadUntil(Function() myDome.card.Input_CloudSensor_Read, CheckState.Unchecked)
-        ReadUntil(Function() If(myDome.card.Multimeter_LinkStrength_Read >= MySettings.Default.Def_Shutter_Link_Minimal_Value, CheckState.Checked, CheckState.Unchecked), CheckState.Checked)
-    End Sub
 
     ''' <summary>
     ''' Runs the test with a quick Simulator shutter (its end state comes after the move time) and no periodic card
@@ -194,13 +175,16 @@ Public Class SafetyTests
                                     myDome.m_Weather.Read_CloudSensorStatus()
                                     r.Item3.Invoke()
                                     Dim l As New List(Of Integer)
+                                    ' A lost link is a card that no longer exists: the Simulator counts no card.
+                                    Dim Simulator As Object = GetType(CardIo).GetField("Card", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(myDome.card)
+                                    Dim Counts As Reflection.FieldInfo = Simulator.GetType().GetField("CardCounts", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                    If r.Item1 = TAction.Info_Close_Shutter_On_Lost_USB_Connection Then Counts.SetValue(Simulator, 0)
                                     For i = 1 To 2
-                                        If r.Item1 = TAction.Info_Close_Shutter_On_Lost_USB_Connection Then myDome.CardError.ErrorNum = 3001
                                         Dome_TopLevel_Command.Card_Inputs_Shutter_Close_selector(r.Item1)
                                         l.Add(myDome.DriverError.ErrorNum)
                                         myDome.DriverError.ErrorNum = 0
                                     Next
-                                    myDome.CardError.ErrorNum = 0
+                                    Counts.SetValue(Simulator, 1)
                                     Return r.Item2 & " " & String.Join("/", l) & " " & Main.Label_Shutter_Emergency_Error.Text.Split("|"c)(0).Trim
                                 End Function))
                     s(Name & "_Enable") = False

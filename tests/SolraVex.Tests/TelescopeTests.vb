@@ -54,18 +54,6 @@ Public Class TelescopeTests
         p.WriteValue("ASCOM.SolraVex.DomeLS", "Telescope ProgId", ProgId)
     End Sub
 
-    ' A click on a control of the main window, on the tab that holds it.
-    Private Shared Sub Click(ByVal Target As Control)
-        Ui(Sub()
-               Dim Parent As Control = Target.Parent
-               Do Until Parent Is Nothing OrElse TypeOf Parent Is TabPage
-                   Parent = Parent.Parent
-               Loop
-               If Parent IsNot Nothing Then Main.TabControl1.SelectedTab = CType(Parent, TabPage)
-               CType(Target, Button).PerformClick()
-           End Sub)
-    End Sub
-
     Private Shared Function Connected() As Boolean
         Dim t As Class_Telescope = myDome.Global_Telescope
         Return t IsNot Nothing AndAlso t.Connect
@@ -114,10 +102,6 @@ Public Class TelescopeTests
     Private Shared Sub WaitDome(ByVal Az As Double)
         WaitFor(Function() AngleOff(myDome.DomeAz, Az) <= 1 AndAlso Not myDome.Slewing(), 90)
     End Sub
-
-    Private Shared Function AngleOff(ByVal a As Double, ByVal b As Double) As Double
-        Return Math.Abs(((a - b) Mod 360 + 540) Mod 360 - 180)
-    End Function
 
     Private Shared Sub SetGeometry(ByVal X0 As Double, ByVal Y0 As Double, ByVal Z0 As Double, ByVal GemAxis As Double, ByVal Radius As Double)
         MySettings.Default.Def_Scope_X0 = X0
@@ -419,6 +403,8 @@ Public Class TelescopeTests
         Assert.Equal(150, DomeFor(45, 120, PierSide.pierWest, Class_Telescope.PartsOfTheSky.PartC), 6)
         Assert.Equal("Map.", myDome.MapPointsIndicator)
         Assert.Equal(100, DomeFor(45, 120, PierSide.pierEast, Class_Telescope.PartsOfTheSky.PartC), 6)
+        ' Between two points as near, the azimuths 345 and 25 are weighted alike, across north.
+        Assert.Equal(5, DomeFor(30, 0, PierSide.pierEast, Class_Telescope.PartsOfTheSky.PartA), 6)
         ' No point within Def_MapPoint_Radius (10) of azimuth 200: the computed azimuth.
         Assert.Equal(200, DomeFor(45, 200, PierSide.pierWest, Class_Telescope.PartsOfTheSky.PartD), 6)
         Assert.Equal("St.", myDome.MapPointsIndicator)

@@ -6,10 +6,6 @@ Imports ASCOM.SolraVex.My
 ''' </summary>
 Public Class WeatherTests
 
-    Private Shared Function DataFile(ByVal Name As String) As String
-        Return IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Weather", Name)
-    End Function
-
     ''' <summary>Sets the sources, runs the action on the window's thread, then puts every source back to None.</summary>
     Private Shared Function WithSources(Of T)(ByVal Station As String, ByVal StationFile As String, ByVal Cloud As String, ByVal CloudFile As String,
                                              ByVal Sqm As String, ByVal SqmFile As String, ByVal Read As Func(Of T)) As T
@@ -29,16 +25,6 @@ Public Class WeatherTests
             s.Def_Internal_Sensors_Read_Interval = Interval
         End Try
     End Function
-
-    ''' <summary>
-    ''' The Simulator card draws its rain and cloud inputs at random on each read; reads them until both are dry so
-    ''' that only the files decide.
-    ''' </summary>
-    Private Shared Sub CardInputsDry()
-        For i = 1 To 500
-            If myDome.card.Input_RainSensor_Read = CheckState.Unchecked And myDome.card.Input_CloudSensor_Read = CheckState.Unchecked Then Exit Sub
-        Next
-    End Sub
 
     Private Shared Function StationShown(ByVal w As Weather) As String
         Return String.Join(" | ", {w.WeatherStationData_Txt, w.HW_WindSpeed_Average_txt, w.HW_Wind_Direction_Txt, w.HW_OutdorTemperature_Txt,
