@@ -135,7 +135,3 @@ Namespace Global.DomeMapPoint_DLL
 
 End Namespace
 
-' Dome_TopLevel_Command.vb also imports SphericalUtils, DomeMapPoint and the alias DomeMapPoint =
-' DomeMapPoint.Module1, using no member of them. They are left undeclared: a namespace DomeMapPoint,
-' here or in a referenced assembly, makes the alias an error (BC31403), while Imports of names that do
-' not exist are only warning BC40056, which the project turns off.

@@ -7,12 +7,22 @@ Public Class Message_Form
     Friend WithEvents Label_Info As System.Windows.Forms.Label
 
     Public Sub New()
-        Label_Info = New System.Windows.Forms.Label With {.Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter, .Font = New Font("Microsoft Sans Serif", 12.0!)}
-        Controls.Add(Label_Info)
-        ClientSize = New Size(420, 160)
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        StartPosition = FormStartPosition.CenterScreen
-        TopMost = True
+        InitializeComponent()
+    End Sub
+
+    Private Sub InitializeComponent()
+        Me.Label_Info = New System.Windows.Forms.Label
+        Me.SuspendLayout()
+        Me.Label_Info.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Label_Info.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.Label_Info.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!)
+        Me.ClientSize = New System.Drawing.Size(420, 160)
+        Me.Controls.Add(Me.Label_Info)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.TopMost = True
+        Me.Name = "Message_Form"
+        Me.ResumeLayout(False)
     End Sub
 
 End Class

@@ -4,18 +4,36 @@
 Public Class MiveViaAboutBox
     Inherits System.Windows.Forms.Form
 
+    Friend WithEvents Label_Info As System.Windows.Forms.Label
+    Friend WithEvents ButtonOK As System.Windows.Forms.Button
+
     Public Sub New()
-        Dim Info As New System.Windows.Forms.Label With {.Location = New Point(12, 12), .Size = New Size(376, 110),
-            .Text = myDome.csDriverDescription & Environment.NewLine & "Version " & My.Application.Info.Version.ToString & Environment.NewLine & Environment.NewLine & "ASCOM dome driver: " & myDome.csDriverID}
-        Dim ButtonOK As New System.Windows.Forms.Button With {.Text = "OK", .Location = New Point(300, 130), .DialogResult = DialogResult.OK}
-        AddHandler ButtonOK.Click, Sub() Close()
-        Controls.Add(Info)
-        Controls.Add(ButtonOK)
-        AcceptButton = ButtonOK
-        ClientSize = New Size(400, 165)
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        StartPosition = FormStartPosition.CenterParent
-        Text = "About " & myDome.csDriverDescription
+        InitializeComponent()
+    End Sub
+
+    Private Sub InitializeComponent()
+        Me.Label_Info = New System.Windows.Forms.Label
+        Me.ButtonOK = New System.Windows.Forms.Button
+        Me.SuspendLayout()
+        Me.Label_Info.Location = New System.Drawing.Point(12, 12)
+        Me.Label_Info.Size = New System.Drawing.Size(376, 110)
+        Me.Label_Info.Text = myDome.csDriverDescription & Environment.NewLine & "Version " & My.Application.Info.Version.ToString & Environment.NewLine & Environment.NewLine & "ASCOM dome driver: " & myDome.csDriverID
+        Me.ButtonOK.Location = New System.Drawing.Point(300, 130)
+        Me.ButtonOK.Text = "OK"
+        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.ClientSize = New System.Drawing.Size(400, 165)
+        Me.Controls.Add(Me.Label_Info)
+        Me.Controls.Add(Me.ButtonOK)
+        Me.AcceptButton = Me.ButtonOK
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Name = "MiveViaAboutBox"
+        Me.Text = "About " & myDome.csDriverDescription
+        Me.ResumeLayout(False)
+    End Sub
+
+    Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
+        Me.Close()
     End Sub
 
 End Class
