@@ -134,4 +134,3 @@ Namespace Global.DomeMapPoint_DLL
     End Class
 
 End Namespace
-
