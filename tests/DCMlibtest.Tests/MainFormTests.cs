@@ -117,7 +117,7 @@ namespace DCMlibtest.Tests
         }
 
         [Fact]
-        public void SetValuesReadBack()
+        public void SetImpulsesPerTurnReadsBack()
         {
             Click("Button2Click");
             SetText("impperturn", "1024");
