@@ -54,18 +54,6 @@ Public Class TelescopeTests
         p.WriteValue("ASCOM.SolraVex.DomeLS", "Telescope ProgId", ProgId)
     End Sub
 
-    ' A click on a control of the main window, on the tab that holds it.
-    Private Shared Sub Click(ByVal Target As Control)
-        Ui(Sub()
-               Dim Parent As Control = Target.Parent
-               Do Until Parent Is Nothing OrElse TypeOf Parent Is TabPage
-                   Parent = Parent.Parent
-               Loop
-               If Parent IsNot Nothing Then Main.TabControl1.SelectedTab = CType(Parent, TabPage)
-               CType(Target, Button).PerformClick()
-           End Sub)
-    End Sub
-
     Private Shared Function Connected() As Boolean
         Dim t As Class_Telescope = myDome.Global_Telescope
         Return t IsNot Nothing AndAlso t.Connect
@@ -114,10 +102,6 @@ Public Class TelescopeTests
     Private Shared Sub WaitDome(ByVal Az As Double)
         WaitFor(Function() AngleOff(myDome.DomeAz, Az) <= 1 AndAlso Not myDome.Slewing(), 90)
     End Sub
-
-    Private Shared Function AngleOff(ByVal a As Double, ByVal b As Double) As Double
-        Return Math.Abs(((a - b) Mod 360 + 540) Mod 360 - 180)
-    End Function
 
     Private Shared Sub SetGeometry(ByVal X0 As Double, ByVal Y0 As Double, ByVal Z0 As Double, ByVal GemAxis As Double, ByVal Radius As Double)
         MySettings.Default.Def_Scope_X0 = X0
@@ -180,7 +164,7 @@ Public Class TelescopeTests
         PointScope(30, 75)
         Click(Main.ButtonTelescopeHome)
         ' Home is on the meridian at the equator: altitude 90 - 50 (the site latitude), azimuth 180.
-        WaitFor(Function() Math.Abs(myDome.Global_Telescope.Alt - 40) < 0.01 AndAlso Math.Abs(myDome.Global_Telescope.Az - 180) < 0.01 AndAlso Scope.AtHome, 40)
+        WaitFor(Function() Math.Abs(myDome.Global_Telescope.Alt - 40) < 0.01 AndAlso Math.Abs(myDome.Global_Telescope.Az - 180) < 0.01 AndAlso myDome.Global_Telescope.ObjectInfo = "Home", 40)
         Click(Main.ButtonTelescopePark)
         WaitFor(Function() Ui(Function() Main.ButtonTelescopePark.Text = "UnPark" AndAlso Main.Telescope_Status.Text = "Parked") AndAlso Scope.AtPark, 40)
         Click(Main.ButtonTelescopePark)
@@ -226,7 +210,8 @@ Public Class TelescopeTests
                                     Dim Until As Date = Now.AddSeconds(150)
                                     Do Until Seen.Contains("disconnected") OrElse Now > Until
                                         Note("connected", Scope.Connected)
-                                        Note("home", Scope.AtHome)
+                                        Dim T As Class_Telescope = myDome.Global_Telescope
+                                        Note("home", T IsNot Nothing AndAlso T.ObjectInfo = "Home")
                                         Note("parked", Scope.AtPark)
                                         Note("unparked", Seen.Contains("parked") AndAlso Not Scope.AtPark)
                                         Note("disconnected", Seen.Contains("unparked") AndAlso Not Scope.Connected)
@@ -418,6 +403,8 @@ Public Class TelescopeTests
         Assert.Equal(150, DomeFor(45, 120, PierSide.pierWest, Class_Telescope.PartsOfTheSky.PartC), 6)
         Assert.Equal("Map.", myDome.MapPointsIndicator)
         Assert.Equal(100, DomeFor(45, 120, PierSide.pierEast, Class_Telescope.PartsOfTheSky.PartC), 6)
+        ' Between two points as near, the azimuths 345 and 25 are weighted alike, across north.
+        Assert.Equal(5, DomeFor(30, 0, PierSide.pierEast, Class_Telescope.PartsOfTheSky.PartA), 6)
         ' No point within Def_MapPoint_Radius (10) of azimuth 200: the computed azimuth.
         Assert.Equal(200, DomeFor(45, 200, PierSide.pierWest, Class_Telescope.PartsOfTheSky.PartD), 6)
         Assert.Equal("St.", myDome.MapPointsIndicator)
