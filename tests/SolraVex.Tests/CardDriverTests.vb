@@ -212,7 +212,9 @@ Public Class CardDriverTests
         WaitFor(Function() Done AndAlso Ui(Function() myDome.card.CardExists AndAlso myDome.card.CardType = Type AndAlso Main.BackGround_Dome_State.IsBusy), 30)
     End Sub
 
+    ''' <summary>The kept settings, read once the driver has started and copied its profile into them.</summary>
     Private Shared Function Keep() As Object()
+        Assert.True(Main.loaded)
         Return Kept.Select(Function(Name) MySettings.Default(Name)).ToArray()
     End Function
 
