@@ -155,6 +155,7 @@ Partial Public Class Config
     Private Sub ButtonSaveSettings_Click(sender As Object, e As EventArgs) Handles ButtonSaveSettings.Click
         ' Only OK saves; Cancel leaves the unsaved flag as it is.
         If MsgBox("Do You want Save Settings?", MsgBoxStyle.OkCancel, "Save Settings") = MsgBoxResult.Ok Then
+            Validate_Limits()
             SaveSettings()
             zn_DefUpdated = False
         End If

@@ -2927,6 +2927,7 @@ Partial Class Config
         Me.Label198.Text = "Start time (HH:MM)"
         Me.Def_Daily_Start_On_Time_Offset.Location = New System.Drawing.Point(393, 20)
         Me.Def_Daily_Start_On_Time_Offset.Name = "Def_Daily_Start_On_Time_Offset"
+        Me.Def_Daily_Start_On_Time_Offset.Mask = "00:00"
         Me.Def_Daily_Start_On_Time_Offset.Size = New System.Drawing.Size(50, 20)
         Me.Label199.Location = New System.Drawing.Point(254, 50)
         Me.Label199.Name = "Label199"
@@ -2934,6 +2935,7 @@ Partial Class Config
         Me.Label199.Text = "Rise offset (HH:MM)"
         Me.Def_Daily_Start_On_Object_Rise_Offset.Location = New System.Drawing.Point(393, 47)
         Me.Def_Daily_Start_On_Object_Rise_Offset.Name = "Def_Daily_Start_On_Object_Rise_Offset"
+        Me.Def_Daily_Start_On_Object_Rise_Offset.Mask = "00:00"
         Me.Def_Daily_Start_On_Object_Rise_Offset.Size = New System.Drawing.Size(50, 20)
         '
         'GroupBox_Daily_Finish
@@ -2964,6 +2966,7 @@ Partial Class Config
         Me.Label200.Text = "Finish time (HH:MM)"
         Me.Def_Daily_Finish_On_Time_Offset.Location = New System.Drawing.Point(399, 20)
         Me.Def_Daily_Finish_On_Time_Offset.Name = "Def_Daily_Finish_On_Time_Offset"
+        Me.Def_Daily_Finish_On_Time_Offset.Mask = "00:00"
         Me.Def_Daily_Finish_On_Time_Offset.Size = New System.Drawing.Size(50, 20)
         Me.Label201.Location = New System.Drawing.Point(260, 50)
         Me.Label201.Name = "Label201"
@@ -2971,6 +2974,7 @@ Partial Class Config
         Me.Label201.Text = "Set offset (HH:MM)"
         Me.Def_Daily_Finish_On_Object_Set_Offset.Location = New System.Drawing.Point(399, 47)
         Me.Def_Daily_Finish_On_Object_Set_Offset.Name = "Def_Daily_Finish_On_Object_Set_Offset"
+        Me.Def_Daily_Finish_On_Object_Set_Offset.Mask = "00:00"
         Me.Def_Daily_Finish_On_Object_Set_Offset.Size = New System.Drawing.Size(50, 20)
         '
         'Program

@@ -114,7 +114,7 @@ Partial Public Class Config
         ' The prompt appears only when zn_DefUpdated is True. Cancel skips the save but does not
         ' stop the close, because e.Cancel is never set.
         If zn_DefUpdated = True Then
-            If MsgBox("Save Settings?", vbOKCancel) = MsgBoxResult.Ok Then SaveSettings()
+            If MsgBox("Save Settings?", vbOKCancel) = MsgBoxResult.Ok Then Validate_Limits() : SaveSettings()
         End If
 
         ' The main window's position is stored here as well, under its own id, but only while that

@@ -399,6 +399,8 @@ Partial Module Dome_TopLevel_Command
         Disable_Sync_Modes_Top()
 
         Wait_For_Dome_Stop()
+        ' A Stop during the Simulator's turn home ends the move here.
+        If myDome.DomeAction = CardIo.TAction.DomeDoNothing Then Exit Sub
         ExecuteScript_PreSet("Before Home")
 
         myDome.log.AddToLog(myDome.DomeAction, myDome.DomeAzCounter, "GoTo Home")
@@ -577,6 +579,7 @@ Partial Module Dome_TopLevel_Command
         myDome_Derotate_Top()
 
         Dome_Inertia_Table_MaxSteps = My.Settings.Def_Dome_Inertia_Calibration_Steps
+        ReDim Preserve Dome_Inertia_Table(Dome_Inertia_Table_MaxSteps - 1)
         Dome_Inertia_Table_Exists = False
         Dome_Inertia_Current_Step = 0
 
@@ -591,8 +594,7 @@ Partial Module Dome_TopLevel_Command
 
         c = 0
         a = 0
-        ' Step i requests i counts, so index 0 requests none. Dome_Inertia_Table is not resized
-        ' here, so it must already hold Def_Dome_Inertia_Calibration_Steps entries.
+        ' Step i requests i counts, so index 0 requests none.
         For i = 0 To Dome_Inertia_Table_MaxSteps - 1
             myDome.DomeAction = CardIo.TAction.Dome_Calibrate_Motor_Inertia
 

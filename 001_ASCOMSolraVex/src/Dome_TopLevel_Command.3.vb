@@ -614,9 +614,10 @@ Partial Module Dome_TopLevel_Command
           ByVal MessageTime As String, _
         Optional ByVal Title As String = "Script Message")
 
+        ' Shown, refreshed and closed on the main window's thread, which pumps its messages.
         Dim fMessage_Form As New Message_Form
         fMessage_Form.Label_Info.Text = MessageTXT
-        fMessage_Form.Show()
+        myDome.MiveViaMainForm.BeginInvoke(New MethodInvoker(AddressOf fMessage_Form.Show))
         Dim sec_to_wait As Double = My_CDbl(MessageTime)
         ' A time that converts to 0 shows the window for 5 s. A negative time closes it at once.
         If sec_to_wait = 0 Then sec_to_wait = 5
@@ -626,12 +627,15 @@ Partial Module Dome_TopLevel_Command
             ' Elapsed time is measured from the clock each pass, so slow pauses do not stretch the
             ' total.
             Time_ = DateDiff(DateInterval.Second, Time_Start, Now)
-            fMessage_Form.Text = Title & " : " & (sec_to_wait - Time_)
+            myDome.MiveViaMainForm.BeginInvoke(New Action(Of Message_Form, String)(AddressOf Message_Window_Title), fMessage_Form, Title & " : " & (sec_to_wait - Time_))
             Pause_Soft(1000)
-            fMessage_Form.Refresh()
         Loop
-        fMessage_Form.Close()
+        myDome.MiveViaMainForm.BeginInvoke(New MethodInvoker(AddressOf fMessage_Form.Close))
         fMessage_Form = Nothing
+    End Sub
+    Private Sub Message_Window_Title(ByVal fMessage_Form As Message_Form, ByVal Title As String)
+        fMessage_Form.Text = Title
+        fMessage_Form.Refresh()
     End Sub
     Public Sub MyDome_Wait_Top(ByVal DomeWaitForMiliseconds As Long)
         ' Queued as an action rather than blocking here.

@@ -22,7 +22,7 @@ Partial Module Dome_TopLevel_Command
         Finish_Script_On_Object_Set_Offset = My.Settings.Def_Daily_Start_On_Object_Rise_Offset
 
         ' Old_Day_Number starts from the saved day number, so a restart on the same day keeps the
-        ' start flag; the object is then worked out below.
+        ' start flag; the object is then worked out below, as it is when another one is selected.
         If Old_Day_Number <> DateAndTime.Now.DayOfYear Then 'Kui kontrolli tsükkel on käinud ühe päev  siis uuendame kõiki planeetide ajad ning jõudude asetused horizonati
             Old_Day_Number = DateAndTime.Now.DayOfYear
             My.Settings.Def_Daily_Start_Script_OldDayNumber = Old_Day_Number
@@ -35,7 +35,7 @@ Partial Module Dome_TopLevel_Command
             ' settings.
             Config_Read_Write_to_Registry(myDome.DomeProfile, myDome.csDriverID, myDome.csDriverDescription, TReadWriteSelector.selSave) 'Salvestame True Olekud
         End If
-        If Planet.Name Is Nothing Then
+        If Planet.Name Is Nothing OrElse Planet.Name <> Get_Planet(My.Settings.Def_Daily_Object_Selector).Name Then
             Planet = Get_Planet(My.Settings.Def_Daily_Object_Selector)
             Calculate_Current_Sun_Moon_Position(Planet, My_Date)
         End If

@@ -55,7 +55,7 @@ Partial Module Dome_TopLevel_Command
     Public Dome_Inertia_Table_MaxSteps As Long = My.Settings.Def_Dome_Inertia_Calibration_Steps
     Public Dome_Inertia_Table_FileName As String = "MiveVia_DomeInertia_Table.txt"
     ''' <summary>
-    ''' Sized from the setting once at module start. The upper bound of MaxSteps - 1 gives
+    ''' Sized from the setting at module start and again where MaxSteps is set. The upper bound of MaxSteps - 1 gives
     ''' MaxSteps elements.
     ''' </summary>
     Public Dome_Inertia_Table(Dome_Inertia_Table_MaxSteps - 1) As Long

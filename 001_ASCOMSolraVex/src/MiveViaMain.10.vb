@@ -473,6 +473,7 @@ Partial Public Class MiveViaMain
 
     Private Sub ButtonScript_Load_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonScript_Load.Click
         ' Unlike choosing a name, this appends to whatever text is already in the editor.
+        Script.m_Script.Clear()
         Script.ScriptLoad(ScriptName.Text, Script)
 
         For Each Item As DomeScriptProcesor.TScriptLine In Script.m_Script
@@ -568,10 +569,9 @@ Partial Public Class MiveViaMain
     End Sub
 
     Private Sub VersionHistoryToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VersionHistoryToolStripMenuItem.Click
-        ' CurDir is the current working directory, which need not be the program folder.
-        ' Process.Start raises Win32Exception if the file is missing.
-        Dim VersionFile As String = CurDir() + "\Version.txt"
-        System.Diagnostics.Process.Start(VersionFile)
+        ' Shown as Config's View buttons show their files, from beside the program.
+        Dim VersionFile As String = My.Application.Info.DirectoryPath + "\Version.txt"
+        Shell("notepad.exe """ + VersionFile + """", AppWinStyle.NormalFocus)
     End Sub
 
     Public Sub myDome_Stop_Click()

@@ -76,6 +76,8 @@ Partial Class MiveViaMain
 
 
                 Case TAction.Dome_GoToHomePosition
+                    ' The Simulator ends its turn home in this mode; a pass that ended after the click cleared the click's.
+                    myDome.Mode = TAction.Dome_GoToHomePosition
                     Dome_TopLevel_Command.myDome_GoTo_Home_Top()
 
                 Case TAction.Dome_GoToParkPosition

@@ -168,11 +168,11 @@ Public Class Quick_Setup
         End Select
 
 
-        ' Order: inertia table, My.Settings, the Config form's settings, then the registry.
-        Dim DT_tabel As New Dome_Types
-        DT_tabel.Dome_Inertia_Table_Load_Default(Dome_Type.Text)
+        ' Order: My.Settings, the Config form's settings, the inertia table from them, then the registry.
         My.Settings.Save()
         Frm_Config1.SaveSettings()
+        Dim DT_tabel As New Dome_Types
+        DT_tabel.Dome_Inertia_Table_Load_Default(Dome_Type.Text)
         Config_Read_Write_to_Registry(myDome.DomeProfile, csDriverID, csDriverDescription, TReadWriteSelector.selSave)
 
         Frm_Config1.zn_DefUpdated = False

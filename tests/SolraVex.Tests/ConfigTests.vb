@@ -628,4 +628,23 @@ Public Class ConfigTests
     End Function
 #End Region
 
+    <Fact>
+    Public Sub Save_Settings_checks_the_limits_before_it_saves()
+        Dim Cfg As Config = OpenConfig()
+        Ui(Sub() Cfg.Def_DomeHomePosition.Text = "400")
+        Dim Ended As Action(Of Double) = StartClick(Cfg, Cfg.ButtonSaveSettings)
+        Answer("Do You want Save Settings?", "OK", 30)
+        Answer("HomeSensor position value must be positive", "OK", 30)
+        Ended(30)
+        Assert.Equal(0.0, MySettings.Default.Def_DomeHomePosition)
+    End Sub
+
+    <Fact>
+    Public Sub Daily_times_typed_as_digits_are_saved_as_HH_MM()
+        Dim Cfg As Config = OpenConfig()
+        Ui(Sub() Cfg.Def_Daily_Start_On_Time_Offset.Text = "2350")
+        ClickAndAnswer(Cfg, Cfg.ButtonSaveSettings, "Do You want Save Settings?", "OK")
+        Assert.Equal("23:50", MySettings.Default.Def_Daily_Start_On_Time_Offset)
+    End Sub
+
 End Class

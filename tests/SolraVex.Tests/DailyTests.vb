@@ -203,4 +203,23 @@ Public Class DailyTests
         WaitFor(Function() myDome.card.FanOnOff = CheckState.Checked, 20)
     End Sub
 
+    <Fact>
+    Public Sub Start_follows_the_object_selected_after_the_day_began()
+        Dim s = MySettings.Default
+        Script("Daily_Start", "Light")
+        ' The day's object is worked out on the Sun first; then the Moon is selected.
+        s.Def_Daily_Activate_Daily_Scripts = True
+        Threading.Thread.Sleep(2000)
+        Dim Moon As Planet_Struct = Get_Planet("MOON")
+        Calculate_Current_Sun_Moon_Position(Moon, Now)
+        s.Def_Daily_Object_Selector = "MOON"
+        s.Def_Daily_Start_On_Object_Rise = True
+        ' Ten minutes ahead of the Moon's rise plus offset: nothing yet; then passed.
+        s.Def_Daily_Start_On_Object_Rise_Offset = Offset(NowHours - Moon.Rise_Time + 10 / 60)
+        Threading.Thread.Sleep(2000)
+        Assert.False(s.Def_Daily_Start_Script_Was_Rised)
+        s.Def_Daily_Start_On_Object_Rise_Offset = Offset(NowHours - Moon.Rise_Time - 2 / 60)
+        WaitFor(Function() myDome.card.LightOnOff = CheckState.Checked, 20)
+    End Sub
+
 End Class

@@ -667,4 +667,46 @@ Public Class MainWindowTests
 
 #End Region
 
+    <Fact>
+    Public Sub Version_History_shows_Version_txt_from_beside_the_program_through_notepad()
+        Ui(Sub() Main.VersionHistoryToolStripMenuItem.PerformClick())
+        Dim Shown As String = ""
+        WaitFor(Function()
+                    For Each p As Process In Process.GetProcessesByName("xmessage")
+                        Dim Args As String = File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(ChrW(0), " ")
+                        If Args.Contains("Version.txt") Then
+                            Shown = Args
+                            p.Kill()
+                        End If
+                    Next
+                    Return Shown <> ""
+                End Function, 10)
+        Assert.Contains("-file " & Path.Combine(Path.GetDirectoryName(GetType(MiveViaMain).Assembly.Location), "Version.txt"), Shown)
+    End Sub
+
+    <Fact>
+    Public Sub Home_from_the_menu_ends_at_home_after_the_worker_cleared_its_mode_and_Stop_ends_it()
+        StandAt(0)
+        Dome_TopLevel_Command.Reset_DomeCounter_Top()
+        Dome_TopLevel_Command.Reset_DerotateCounter_Top()
+        StandAt(30)
+        ' Queued with the card off: the command worker's passes clear the mode the click set before it takes the move.
+        myDome.card.Power_OnOff_Set(CheckState.Unchecked)
+        WaitFor(Function() myDome.card.Power_OnOff_Get() = CheckState.Unchecked, 10)
+        Ui(Sub() Main.HomeToolStripMenuItem.PerformClick())
+        WaitFor(Function() myDome.Mode = TAction.DomeDoNothing, 10)
+        myDome.card.Power_OnOff_Set(CheckState.Checked)
+        WaitAt(0)
+        ' Stop during the turn home ends it where it stands: no GoTo follows.
+        StandAt(30)
+        Ui(Sub() Main.HomeToolStripMenuItem.PerformClick())
+        WaitFor(Function() myDome.Slewing(), 10)
+        Ui(Sub() Main.ButtonDomeStop.PerformClick())
+        WaitFor(Function() Idle(), 30)
+        Dim StoppedAt As Double = myDome.DomeAz
+        Thread.Sleep(5000)
+        Assert.True(Idle() AndAlso Near(myDome.DomeAz, StoppedAt) AndAlso Not Near(StoppedAt, 0), "stopped at " & StoppedAt & ", now " & myDome.DomeAz)
+        StandAt(0)
+    End Sub
+
 End Class

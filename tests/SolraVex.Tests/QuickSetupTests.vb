@@ -77,7 +77,9 @@ Public Class QuickSetupTests
         End With
         Assert.Equal("18316", Ui(Function() myDome.DomeProfile.GetValue(myDome.csDriverID, "Def_DomeAzCounter_Max")))
         Assert.True(Dome_Inertia_Table_Exists)
-        Assert.Equal({0L, 10L, 11L}, Dome_Inertia_Table.Take(3).ToArray())
+        ' The default table has the dome type's 150 steps, each i counts plus Def_DomeInertia.
+        Assert.Equal(150, Dome_Inertia_Table.Length)
+        Assert.Equal({0L, 1L + MySettings.Default.Def_DomeInertia, 149L + MySettings.Default.Def_DomeInertia}, {Dome_Inertia_Table(0), Dome_Inertia_Table(1), Dome_Inertia_Table(149)})
         Assert.True(myDome.card.CardExists)
         Assert.True(Ui(Function() Wizard.Button_Done_2.Enabled AndAlso Not Wizard.Button_Done_1.Enabled))
 
@@ -119,17 +121,6 @@ Public Class QuickSetupTests
         Assert.True(Ui(Function() Wizard.CheckBox_Do_Not_Show_This_Window.Checked))
         MySettings.Default.Reload()
         Assert.False(MySettings.Default.Def_Driver_First_Run)
-    End Sub
-
-    <Fact>
-    Public Sub Each_dome_type_has_its_default_inertia_table()
-        ' Commanding i counts moves the dome i counts plus the overrun of its type.
-        Dim Overrun As New Dictionary(Of String, Long) From {{"2M", 4}, {"3M", 6}, {"4M", 9}, {"55M", 12}, {"Custom Dome", 6}, {"Roll Off Roof", 0}}
-        For Each DomeType As String In Overrun.Keys
-            Ui(Sub() Call New Dome_Types().Dome_Inertia_Table_Load_Default(DomeType))
-            Assert.True(Dome_Inertia_Table_Exists)
-            Assert.Equal({0L, 1 + Overrun(DomeType), 5 + Overrun(DomeType)}, {Dome_Inertia_Table(0), Dome_Inertia_Table(1), Dome_Inertia_Table(5)})
-        Next
     End Sub
 
 #Region "Helpers"

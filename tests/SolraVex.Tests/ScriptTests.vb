@@ -239,4 +239,35 @@ Public Class ScriptTests
         WaitFor(Function() myDome.card.Shutter_1_State = CardIo.TShutterState.ShutterIsClose AndAlso myDome.DomeAction_List.Count = 0, 120)
     End Sub
 
+    <Fact>
+    Public Sub Load_Clear_Load_shows_each_line_of_the_script_once()
+        Preset("Twice", "GOTO 120", "WAIT 2")
+        Dim Shown As String = Ui(Function()
+                                     Main.TabControl1.SelectedTab = Main.TabPage_Script
+                                     Main.ScriptName.Text = "Twice"
+                                     Main.Button_ScriptClear.PerformClick()
+                                     Main.ButtonScript_Load.PerformClick()
+                                     Main.Button_ScriptClear.PerformClick()
+                                     Main.ButtonScript_Load.PerformClick()
+                                     Dim Text As String = Main.ScriptRichTextBox.Text
+                                     Main.TabControl1.SelectedTab = Main.TabPage_Main
+                                     Return Text
+                                 End Function)
+        Assert.Equal({"GOTO 120", "WAIT 2", ""}, Shown.Split(ChrW(10)).Select(Function(l) l.Trim).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub MESSAGE_from_the_command_worker_shows_its_window_on_the_main_windows_thread()
+        Dim Worker As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub() MyMessageWindow("Dome is open", "3", "Script Message"))
+        Dim Shown As Message_Form = Nothing
+        WaitFor(Function()
+                    Shown = OpenForms().OfType(Of Message_Form)().FirstOrDefault()
+                    Return Shown IsNot Nothing AndAlso Shown.IsHandleCreated
+                End Function, 10)
+        Assert.False(Ui(Function() Shown.InvokeRequired))
+        Assert.Equal("Dome is open", Ui(Function() Shown.Label_Info.Text))
+        Worker.Wait()
+        WaitFor(Function() Not OpenForms().Contains(Shown), 10)
+    End Sub
+
 End Class
