@@ -47,9 +47,9 @@ Public Class CalibrationTests
     Public Sub Inertia_calibration_writes_the_table_that_Load_reads_back()
         Dim Steps As Integer = MySettings.Default.Def_Dome_Inertia_Calibration_Steps
         Dim TableFile As String = CStr(myDome.log.GetLogFileName("C:\MiveVia\" & Dome_Inertia_Table_FileName, Dome_Inertia_Table_FileName))
-        ' Two steps more than the table holds, as Quick Setup's dome types raise the count.
-        Dim Count As Integer = Dome_Inertia_Table.Length + 2
-        MySettings.Default.Def_Dome_Inertia_Calibration_Steps = Count
+        ' Sized at start for fewer steps than the calibration is then set to, as Quick Setup's dome types raise them.
+        Dome_Inertia_Table = New Long(3) {}
+        MySettings.Default.Def_Dome_Inertia_Calibration_Steps = 6
         Dome_Inertia_Table_Exists = False
         Try
             Dim D As New Dome
@@ -58,16 +58,17 @@ Public Class CalibrationTests
 
             ' One "index; count;" line a step; the Simulator has no inertia, so i counts asked give i.
             Dim Written As Long() = File.ReadAllLines(TableFile).Select(Function(l) CLng(l.Split(";"c)(1))).ToArray()
-            Assert.Equal(Enumerable.Range(0, Count).Select(Function(i) CLng(i)).ToArray(), Written)
+            Assert.Equal({0L, 1L, 2L, 3L, 4L, 5L}, Written)
             Array.Clear(Dome_Inertia_Table, 0, Dome_Inertia_Table.Length)
             DomeInertia_Table_Load()
             Assert.True(Dome_Inertia_Table_Exists)
-            Assert.Equal(Written, Dome_Inertia_Table.Take(Count).ToArray())
+            Assert.Equal(Written, Dome_Inertia_Table.Take(6).ToArray())
         Finally
             Dome_Inertia_Table_Exists = False
             File.Delete(TableFile)
             MySettings.Default.Def_Dome_Inertia_Calibration_Steps = Steps
             Dome_Inertia_Table_MaxSteps = Steps
+            ReDim Dome_Inertia_Table(Steps - 1)
         End Try
     End Sub
 
