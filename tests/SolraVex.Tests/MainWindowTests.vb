@@ -671,10 +671,15 @@ Public Class MainWindowTests
     Public Sub Version_History_shows_Version_txt_from_beside_the_program_through_notepad()
         Ui(Sub() Main.VersionHistoryToolStripMenuItem.PerformClick())
         Dim Shown As String = ""
+        ' The notepad.exe stand-in shows the file with xmessage: its command line, read from /proc.
         WaitFor(Function()
-                    For Each p As Process In Process.GetProcessesByName("xmessage")
-                        Dim Args As String = File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(ChrW(0), " ")
-                        If Args.Contains("Version.txt") Then
+                    For Each p As Process In Process.GetProcesses()
+                        Dim Args As String = ""
+                        Try
+                            Args = File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(ChrW(0), " ")
+                        Catch ex As IOException
+                        End Try
+                        If Args.StartsWith("xmessage") AndAlso Args.Contains("Version.txt") Then
                             Shown = Args
                             p.Kill()
                         End If
