@@ -47,6 +47,8 @@ Public Class CalibrationTests
     Public Sub Inertia_calibration_writes_the_table_that_Load_reads_back()
         Dim Steps As Integer = MySettings.Default.Def_Dome_Inertia_Calibration_Steps
         Dim TableFile As String = CStr(myDome.log.GetLogFileName("C:\MiveVia\" & Dome_Inertia_Table_FileName, Dome_Inertia_Table_FileName))
+        ' Sized at start for fewer steps than the calibration is then set to, as Quick Setup's dome types raise them.
+        Dome_Inertia_Table = New Long(3) {}
         MySettings.Default.Def_Dome_Inertia_Calibration_Steps = 6
         Dome_Inertia_Table_Exists = False
         Try
@@ -66,6 +68,7 @@ Public Class CalibrationTests
             File.Delete(TableFile)
             MySettings.Default.Def_Dome_Inertia_Calibration_Steps = Steps
             Dome_Inertia_Table_MaxSteps = Steps
+            ReDim Dome_Inertia_Table(Steps - 1)
         End Try
     End Sub
 

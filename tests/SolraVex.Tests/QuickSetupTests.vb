@@ -77,7 +77,9 @@ Public Class QuickSetupTests
         End With
         Assert.Equal("18316", Ui(Function() myDome.DomeProfile.GetValue(myDome.csDriverID, "Def_DomeAzCounter_Max")))
         Assert.True(Dome_Inertia_Table_Exists)
-        Assert.Equal({0L, 10L, 11L}, Dome_Inertia_Table.Take(3).ToArray())
+        ' The default table has the dome type's 150 steps, each i counts plus Def_DomeInertia.
+        Assert.Equal(150, Dome_Inertia_Table.Length)
+        Assert.Equal({0L, 1L + MySettings.Default.Def_DomeInertia, 149L + MySettings.Default.Def_DomeInertia}, {Dome_Inertia_Table(0), Dome_Inertia_Table(1), Dome_Inertia_Table(149)})
         Assert.True(myDome.card.CardExists)
         Assert.True(Ui(Function() Wizard.Button_Done_2.Enabled AndAlso Not Wizard.Button_Done_1.Enabled))
 
