@@ -56,7 +56,7 @@ Public Class CardDriverTests
             End If
 
             Dim LightRelay As ULong = 1UL << If(V1Card, 7 + 15, 6 - 1)
-            Ui(Sub() Click(Main.Relay_Light))
+            Click(Main.Relay_Light)
             WaitFor(Function() (CardWord(Library) And LightRelay) <> 0, 10)
 
             Assert.Equal(Detected, Ui(Function()
@@ -102,7 +102,7 @@ Public Class CardDriverTests
             End If
             WaitFor(Function() Not myDome.Slewing() AndAlso myDome.card.DomeStop = CheckState.Checked AndAlso Math.Abs(myDome.DomeAz - MySettings.Default.Def_DomeHomePosition) < 1, 60)
         Finally
-            Ui(Sub() Click(Main.ButtonDomeStop))
+            Click(Main.ButtonDomeStop)
             Restore(Saved)
         End Try
     End Sub
@@ -156,7 +156,7 @@ Public Class CardDriverTests
             Dim Err As UInteger
             Call New DCMlib_3_51.DCMClass_3_51().ClearAllDigital(Err)
             WaitFor(Function() Ui(Function() Main.Relay_Light.CheckState) = CheckState.Unchecked, 10)
-            Ui(Sub() Click(Main.Relay_Light))
+            Click(Main.Relay_Light)
             WaitFor(Function() (CardWord("3.51") And (1UL << 20)) <> 0, 10)
         Finally
             Restore(Saved)
@@ -171,13 +171,13 @@ Public Class CardDriverTests
                                     ByVal OpenRelay As ULong, ByVal CloseRelay As ULong, ByVal OpenSwitch As ULong, ByVal CloseSwitch As ULong)
         Card.Inputs = CloseSwitch
         WaitFor(Function() State() = TShutterState.ShutterIsClose, 10)
-        Ui(Sub() Click(OpenButton))
+        Click(OpenButton)
         WaitFor(Function() State() = TShutterState.ShutterIsOpening AndAlso (CardWord(Library) And OpenRelay) = OpenRelay, 20)
         Card.Inputs = 0
         WaitFor(Started, 10)
         Card.Inputs = OpenSwitch
         WaitFor(Function() State() = TShutterState.ShutterIsOpen AndAlso (CardWord(Library) And OpenRelay) = 0 AndAlso Counter() > 0, 20)
-        Ui(Sub() Click(CloseButton))
+        Click(CloseButton)
         WaitFor(Function() State() = TShutterState.ShutterIsClosing AndAlso (CardWord(Library) And (OpenRelay Or CloseRelay)) = CloseRelay, 20)
         Card.Inputs = 0
         WaitFor(Started, 10)
@@ -259,19 +259,19 @@ Public Class CardDriverTests
             Card.Inputs = ShutterCloseSwitch
             WaitFor(Function() Ui(Function() Main.Label_Shutter_1_State_Txt.Text) = "Close", 10)
             Dim Max As String = Math.Round(MySettings.Default.Def_Shutter_1_MaxOpening_Degree).ToString & "°"
-            Ui(Sub() Click(Main.Button_Shuter_1_On))
+            Click(Main.Button_Shuter_1_On)
             WaitFor(Function() Ui(Function() Main.Label_Shutter_1_State_Txt.Text = "Open" AndAlso Main.Label_Shutter_1_Position_In_Degree.Text = Max), 30)
-            Ui(Sub() Click(Main.Button_Shuter_1_Off))
+            Click(Main.Button_Shuter_1_Off)
             WaitFor(Function() Ui(Function() Main.Label_Shutter_1_State_Txt.Text = "Close" AndAlso Main.Label_Shutter_1_Position_In_Degree.Text = "0°"), 30)
             Dim Was As Boolean = Light()
-            Ui(Sub() Click(Main.Relay_Light))
+            Click(Main.Relay_Light)
             WaitFor(Function() Light() <> Was, 5)
 
-            Ui(Sub() Click(Main.Button_Shuter_1_On))
+            Click(Main.Button_Shuter_1_On)
             WaitFor(Function() myDome.card.Shutter_1_State = TShutterState.ShutterIsOpening, 10)
-            Ui(Sub() Click(Main.Button_Shuter_1_Stop))
+            Click(Main.Button_Shuter_1_Stop)
             WaitFor(Function() myDome.card.Shutter_1_State = TShutterState.ShutterStop, 10)
-            Ui(Sub() Click(Main.Relay_Light))
+            Click(Main.Relay_Light)
             WaitFor(Function() Light() = Was, 5)
         Finally
             Restore(Saved)

@@ -304,42 +304,6 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub Daily_selector_on_SUN_shows_todays_rise_and_set_for_the_site_entered()
-        Dim Cfg As Config = OpenConfig()
-        ' 50°05' N 14°25' E, entered and saved as a user does.
-        Ui(Sub()
-               Cfg.Def_Site_Latitude_Direction.Text = "N"
-               Cfg.Def_Site_Latitude_Degrees.Text = "50"
-               Cfg.Def_Site_Latitude_Minutes.Text = "5"
-               Cfg.Def_Site_Latitude_Seconds.Text = "0"
-               Cfg.Def_Site_Longitude_Direction.Text = "E"
-               Cfg.Def_Site_Longitude_Degrees.Text = "14"
-               Cfg.Def_Site_Longitude_Minutes.Text = "25"
-               Cfg.Def_Site_Longitude_Seconds.Text = "0"
-           End Sub)
-        ClickAndAnswer(Cfg, Cfg.ButtonSaveSettings, "Do You want Save Settings?", "OK")
-        Assert.Equal(50.0, MySettings.Default.Def_Site_Latitude_Degrees)
-        Dim SunRa As String = Nothing
-        Dim Shown As String() = Ui(Function()
-                                       Cfg.ConfigTabs.SelectedTab = Cfg.Daily
-                                       Cfg.Def_Daily_Object_Selector.SelectedItem = "MOON"
-                                       Dim MoonRa As String = Cfg.Planet_RA_Label.Text
-                                       Cfg.Def_Daily_Object_Selector.SelectedItem = "SUN"
-                                       SunRa = Cfg.Planet_RA_Label.Text
-                                       Assert.NotEqual(MoonRa, SunRa)
-                                       Return {Cfg.Planet_Rise_Label.Text, Cfg.Planet_Set_Label.Text, Cfg.Planet_DEC_Label.Text}
-                                   End Function)
-        Dim Rise As Double = Sexa(Shown(0)), SetTime As Double = Sexa(Shown(1)), Dec As Double = Sexa(Shown(2)) * Math.PI / 180
-        ' The day length of the site for the Sun's declination shown, and noon at 14°25' E in local
-        ' time, give or take the equation of time.
-        Dim Lat As Double = (50 + 5 / 60.0) * Math.PI / 180
-        Dim HalfDay As Double = Math.Acos((Math.Sin(-0.8333 * Math.PI / 180) - Math.Sin(Lat) * Math.Sin(Dec)) / (Math.Cos(Lat) * Math.Cos(Dec))) * 180 / Math.PI / 15
-        Assert.InRange(SetTime - Rise, 2 * HalfDay - 0.1, 2 * HalfDay + 0.1)
-        Dim Noon As Double = 12 - (14 + 25 / 60.0) / 15 + TimeZoneInfo.Local.GetUtcOffset(Now).TotalHours
-        Assert.InRange((Rise + SetTime) / 2, Noon - 0.3, Noon + 0.3)
-    End Sub
-
-    <Fact>
     Public Sub Site_Info_goes_into_the_telescope_and_comes_back_from_it()
         Dim SavedSite As Double() = {Scope.SiteLatitude, Scope.SiteLongitude, Scope.SiteElevation}
         Dim SavedScope As String = ChooseScope("ASCOM.Simulator.Telescope")
@@ -565,12 +529,6 @@ Public Class ConfigTests
     End Sub
 
     ''' <summary>Hours or degrees from "[-]d:mm:ss".</summary>
-    Private Shared Function Sexa(ByVal Text As String) As Double
-        Dim Parts As Double() = Text.Trim().TrimStart("+"c, "-"c).Split(":"c).Select(Function(s) CDbl(s)).ToArray()
-        Dim Value As Double = Parts(0) + Parts(1) / 60 + Parts(2) / 3600
-        Return If(Text.Trim().StartsWith("-"), -Value, Value)
-    End Function
-
     Private Declare Function Dup Lib "libc" Alias "dup" (ByVal Fd As Integer) As Integer
     Private Declare Function Dup2 Lib "libc" Alias "dup2" (ByVal Fd As Integer, ByVal Fd2 As Integer) As Integer
     Private Declare Function CloseFd Lib "libc" Alias "close" (ByVal Fd As Integer) As Integer

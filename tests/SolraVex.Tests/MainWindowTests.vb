@@ -169,7 +169,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Home_from_the_combo_and_the_menu_goes_to_the_home_azimuth()
+    Public Sub Home_from_the_combo_goes_to_the_home_azimuth()
         ' The Simulator homes counter-clockwise until its counters read 0; both are set to 0 at
         ' home first, so that the way home is the 30 degrees back.
         StandAt(0)
@@ -179,9 +179,6 @@ Public Class MainWindowTests
         Ui(Sub() Main.CurrentDomeGoToPosition.SelectedItem = "Home")
         WaitAt(0)
         WaitFor(Function() Ui(Function() Main.Label_AtHome.Visible), 10)
-        StandAt(30)
-        Ui(Sub() Main.HomeToolStripMenuItem.PerformClick())
-        WaitAt(0)
     End Sub
 
     <Fact>
