@@ -2935,7 +2935,6 @@ Partial Class Config
         Me.Label199.Text = "Rise offset (HH:MM)"
         Me.Def_Daily_Start_On_Object_Rise_Offset.Location = New System.Drawing.Point(393, 47)
         Me.Def_Daily_Start_On_Object_Rise_Offset.Name = "Def_Daily_Start_On_Object_Rise_Offset"
-        Me.Def_Daily_Start_On_Object_Rise_Offset.Mask = "00:00"
         Me.Def_Daily_Start_On_Object_Rise_Offset.Size = New System.Drawing.Size(50, 20)
         '
         'GroupBox_Daily_Finish
@@ -2974,7 +2973,6 @@ Partial Class Config
         Me.Label201.Text = "Set offset (HH:MM)"
         Me.Def_Daily_Finish_On_Object_Set_Offset.Location = New System.Drawing.Point(399, 47)
         Me.Def_Daily_Finish_On_Object_Set_Offset.Name = "Def_Daily_Finish_On_Object_Set_Offset"
-        Me.Def_Daily_Finish_On_Object_Set_Offset.Mask = "00:00"
         Me.Def_Daily_Finish_On_Object_Set_Offset.Size = New System.Drawing.Size(50, 20)
         '
         'Program

@@ -586,11 +586,15 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub Daily_times_typed_as_digits_are_saved_as_HH_MM()
+    Public Sub Daily_times_typed_as_digits_are_saved_as_HH_MM_and_offsets_keep_their_sign()
         Dim Cfg As Config = OpenConfig()
-        Ui(Sub() Cfg.Def_Daily_Start_On_Time_Offset.Text = "2350")
+        Ui(Sub()
+               Cfg.Def_Daily_Start_On_Time_Offset.Text = "2350"
+               Cfg.Def_Daily_Start_On_Object_Rise_Offset.Text = "-01:30"
+           End Sub)
         ClickAndAnswer(Cfg, Cfg.ButtonSaveSettings, "Do You want Save Settings?", "OK")
         Assert.Equal("23:50", MySettings.Default.Def_Daily_Start_On_Time_Offset)
+        Assert.Equal("-01:30", MySettings.Default.Def_Daily_Start_On_Object_Rise_Offset)
     End Sub
 
 End Class

@@ -52,6 +52,21 @@ Public Module Driver
         WaitFor(Function() myDome.MiveViaMainForm.List_PowerFailure.Count > 0, 120)
     End Sub
 
+    ''' <summary>
+    ''' Closes the main window as Exit does, then starts it again as Server.Main does (the
+    ''' harness's start, repeated): the next start of the driver in this process. Gives the time of that start,
+    ''' to the second, as the logs stamp it.
+    ''' </summary>
+    Public Function ExitAndStartAgain() As Date
+        Dim Old As MiveViaMain = Main
+        Ui(Sub() Old.ExitToolStripMenuItem.PerformClick())
+        WaitFor(Function() Old.IsDisposed, 60)
+        Dim Started As Date = Now
+        StartWindow()
+        WaitFor(Function() Idle(), 60)
+        Return Started.AddTicks(-(Started.Ticks Mod TimeSpan.TicksPerSecond))
+    End Function
+
     ''' <summary>Runs an action on the window's thread, as a click does.</summary>
     Public Sub Ui(ByVal Action As Action)
         Main.Invoke(Action)

@@ -97,18 +97,6 @@ Public Class MainWindowTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Closes the main window as Exit does, then starts it again as Server.Main does (the
-    ''' harness's start, repeated): the next start of the driver in this process.
-    ''' </summary>
-    Private Shared Sub ExitAndStartAgain()
-        Dim Old As MiveViaMain = Main
-        Ui(Sub() Old.ExitToolStripMenuItem.PerformClick())
-        WaitFor(Function() Old.IsDisposed, 60)
-        StartWindow()
-        WaitFor(Function() Idle(), 60)
-    End Sub
-
 #End Region
 
 #Region "GoTo"

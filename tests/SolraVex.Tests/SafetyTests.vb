@@ -266,13 +266,11 @@ Public Class SafetyTests
 
     <Fact>
     Public Sub The_first_pass_reads_the_card_sensors_at_once()
-        Dim Dummy = Main
-        Dim Lines = Function(Log As String) {IO.Path.Combine(IO.Path.GetDirectoryName(Log), "Old_" & IO.Path.GetFileName(Log)), Log}.Where(Function(f) IO.File.Exists(f)).SelectMany(Function(f) IO.File.ReadAllLines(f))
+        Dim Start As Date = ExitAndStartAgain()
         Dim Stamp = Function(l As String) Date.ParseExact(l.Replace("-", "/"), "yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
-        Dim Since As String = Format(Process.GetCurrentProcess().StartTime, "yyyy/MM/dd HH:mm:ss")
-        Dim Start As Date = Stamp(Lines(MyLog.m_LogFilename_Program).Last(Function(l) String.CompareOrdinal(l, Since) >= 0 AndAlso l.Contains("; -Driver Start- ")).Substring(0, 19))
         Dim SensorLog As String = myDome.log.GetLogFileName("c:\MiveVia\MiveViaUSBCard_InternalSensors_Log.txt", "MiveViaUSBCard_InternalSensors_Log.txt")
-        Dim FirstRead As Date = Lines(SensorLog).Select(Function(l) Stamp(l.Substring(11, 19))).First(Function(d) d >= Start)
+        Dim Lines = {IO.Path.Combine(IO.Path.GetDirectoryName(SensorLog), "Old_" & IO.Path.GetFileName(SensorLog)), SensorLog}.Where(Function(f) IO.File.Exists(f)).SelectMany(Function(f) IO.File.ReadAllLines(f))
+        Dim FirstRead As Date = Lines.Select(Function(l) Stamp(l.Substring(11, 19))).First(Function(d) d >= Start)
         ' Well inside the 60 s read interval, so the close rules count on read inputs, not on the unread defaults.
         Assert.InRange((FirstRead - Start).TotalSeconds, 0, 30)
     End Sub
