@@ -1147,11 +1147,12 @@ Public Class CardIo
 
 	''' <summary>
 	''' When st_ReadExtCounter is set, real cards return the rotate counter and ignore CounterNr and
-	''' direction. If the card call fails, On Error Resume Next skips the assignment and 0 is
-	''' returned.
+	''' direction. If the card call fails, On Error Resume Next skips the assignment and the last
+	''' counter read, myDome.DomeAzCounter, is returned.
 	''' </summary>
 	Public Function CardReadCounter(ByVal CounterNr As Integer, ByVal direction As TDomeState) As Integer
 		On Error Resume Next
+		CardReadCounter = CInt(myDome.DomeAzCounter)
 		WaitForCommandEnd()
 		mCommandInProgres = True
 		If Dome_TopLevel_Command.st_ReadExtCounter Then
@@ -1329,6 +1330,7 @@ Public Class CardIo
 		WaitForCommandEnd()
 		mCommandInProgres = True
 		Card.PowerOnOff() = value
+		mPowerOnOff = value
 		mCommandInProgres = False
 
 		Return (value)
