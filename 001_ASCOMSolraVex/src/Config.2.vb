@@ -308,6 +308,7 @@ Partial Public Class Config
                                     val1 = CByte(My_CDbl(obj.Text))
                                 Case Else
                                     MsgBox("Save Settings - Unhandlet settings type")
+                                    val1 = My.Settings(vn_FuncName)
                             End Select
 
                             My.Settings(vn_FuncName) = val1
