@@ -261,9 +261,11 @@ Partial Public Class Config
     Private Sub Def_WeatherScanInterval_TextChanged(sender As Object, e As EventArgs) Handles Def_WeatherScanInterval.TextChanged
         If Not (myDome.m_Weather Is Nothing) Then
             ' The new interval reaches the live weather object at once. The form is marked as
-            ' changed only when that object exists. CInt throws on empty or non-numeric text and
+            ' changed only when that object exists. Empty or non-numeric text is skipped, and CInt
             ' rounds decimals.
-            myDome.m_Weather.RefreshInterval = CInt(Def_WeatherScanInterval.Text)
+            If IsNumeric(Def_WeatherScanInterval.Text) Then
+                myDome.m_Weather.RefreshInterval = CInt(Def_WeatherScanInterval.Text)
+            End If
             zn_DefUpdated = True
         End If
     End Sub
