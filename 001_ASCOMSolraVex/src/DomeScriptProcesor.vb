@@ -33,6 +33,8 @@ Public Class DomeScriptProcesor
 
         p = s.IndexOf(" ")
 
+        s = s.Trim
+
         ''======================================Output between ' ' = do not trim
         If s(0) = "'" Then
             ' Example: after "MESSAGE" is taken from "MESSAGE 'Dome open' 5", s is "'Dome open'
@@ -76,7 +78,7 @@ Public Class DomeScriptProcesor
 
         Script.ScriptName = ScriptName
 
-        If My.Computer.FileSystem.FileExists(fn) Then
+        If My.Computer.FileSystem.FileExists(fn) AndAlso file IsNot Nothing Then
             Do Until file.EndOfStream
                 Dim cmd As String = ""
                 Dim par1 As String = ""
