@@ -264,8 +264,8 @@ Partial Module Dome_TopLevel_Command
         ftpConn.Password = password
         ftpConn.TransferType = FTPTransferType
         ftpConn.Connect()
-        ' Each step swallows its own error, so True here means only that the connection opened and
-        ' closed, not that the upload or rename succeeded.
+        ' Each step but the upload swallows its own error, so True here means the upload succeeded,
+        ' not that the rename did.
         Try
           ftpConn.DeleteFile(TempUri.LocalPath)
         Catch ex As Exception
@@ -273,6 +273,8 @@ Partial Module Dome_TopLevel_Command
         Try
           ftpConn.UploadFile(FileName, TempUri.LocalPath)
         Catch ex As Exception
+          ftpConn.Close()
+          Throw
         End Try
         Try
           ftpConn.DeleteFile(serverUri.LocalPath)
@@ -297,10 +299,7 @@ Partial Module Dome_TopLevel_Command
             My.Computer.FileSystem.DeleteFile(TempUri.LocalPath)
           Catch ex As Exception
           End Try
-          Try
-            My.Computer.FileSystem.CopyFile(FileName, TempUri.LocalPath)
-          Catch ex As Exception
-          End Try
+          My.Computer.FileSystem.CopyFile(FileName, TempUri.LocalPath)
           Try
             My.Computer.FileSystem.DeleteFile(serverUri.LocalPath)
           Catch ex As Exception
@@ -350,6 +349,7 @@ Partial Module Dome_TopLevel_Command
           ftpConn.Password = password
           ftpConn.TransferType = FTPTransferType.ASCII
           ftpConn.Connect()
+          Try
 
           Dim LocalFile As String = My.Settings.Def_Ftp_Server_Command_FileName
           If My.Computer.FileSystem.FileExists(LocalFile) Then
@@ -366,8 +366,10 @@ Partial Module Dome_TopLevel_Command
           End If
           ' Reading consumes the file: once it is read, the server copy is deleted.
           ftpConn.DeleteFile(serverUri.LocalPath)
-          ftpConn.Close()
           StringFromFile = ReadTxt
+          Finally
+            ftpConn.Close()
+          End Try
         Catch ex As Exception
           ' Any failure gives an empty string, the same result as an empty file.
           StringFromFile = ""
@@ -401,8 +403,11 @@ Partial Module Dome_TopLevel_Command
       ftpConn.UserName = username
       ftpConn.Password = password
       ftpConn.Connect()
-      ftpConn.DeleteFile(serverUri.LocalPath)
-      ftpConn.Close()
+      Try
+        ftpConn.DeleteFile(serverUri.LocalPath)
+      Finally
+        ftpConn.Close()
+      End Try
     Catch ex As Exception
     End Try
   End Sub
