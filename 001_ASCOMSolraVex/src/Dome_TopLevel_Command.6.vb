@@ -87,7 +87,7 @@ Partial Module Dome_TopLevel_Command
         End If
         'Nüüd vaatame kuidas käitume kui skriti lõppeb kas ajapunkt on saabunud või object on sunriselauses kui ka lõppeb
         If My.Settings.Def_Daily_Finish_On_Time Or My.Settings.Def_Daily_Finish_On_Object_Set Then 'Kui on vajutatud suvanda peale siis lõppeb object set kui aeg siis aeg
-            If Current_Time_FileName_Script_Converted >= Finish_Script_Activate_On_Object_Rise_OrSet_At And My.Settings.Def_Daily_Finish_Script_Was_Rised = False Then 'Kui praegune aeg on sobiv ja skript pole käivitunud
+            If Current_Time_FileName_Script_Converted >= Finish_Script_Activate_On_Object_Rise_OrSet_At And (Finish_Script_Activate_On_Object_Rise_OrSet_At >= Start_Script_Activate_On_Object_Rise_OrSet_At Or Current_Time_FileName_Script_Converted < Start_Script_Activate_On_Object_Rise_OrSet_At) And My.Settings.Def_Daily_Finish_Script_Was_Rised = False Then 'Kui praegune aeg on sobiv ja skript pole käivitunud
                 If Daily_Start_On_Week_Day() = True Then 'Kontrollime kas on täna aktiivne
                     My.Settings.Def_Daily_Finish_Script_Was_Rised = True  'Fiksime false
                     My.Settings.Save()
@@ -276,8 +276,8 @@ Partial Module Dome_TopLevel_Command
         ' On any failure both times keep their earlier values. For a struct fresh from Get_Planet
         ' that is zero, so the start target becomes just the rise offset.
         Try
-            SunOrMoon.Rise_Time = CDbl(EventList(3))
-            SunOrMoon.Set_Time = CDbl(EventList(4))
+            If CInt(EventList(1)) > 0 Then SunOrMoon.Rise_Time = CDbl(EventList(3))
+            If CInt(EventList(2)) > 0 Then SunOrMoon.Set_Time = CDbl(EventList(3 + CInt(EventList(1))))
         Catch ex As Exception
         End Try
 
