@@ -435,6 +435,12 @@ Partial Module Dome_TopLevel_Command
                 myDome.card.CardClose()
 
             Catch ex As System.Exception
+                If myDome.card IsNot Nothing Then
+                    Try
+                        myDome.card.CardClose()
+                    Catch exClose As System.Exception
+                    End Try
+                End If
             End Try
         Next
 
