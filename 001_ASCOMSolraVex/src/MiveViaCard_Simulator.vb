@@ -827,8 +827,9 @@ Public Class MiveViaCard_Simulator
             If (Out(TOutRole.RotateCCW) = CheckState.Checked) And (Out(TOutRole.RotateCW) = CheckState.Unchecked) Then DomeRotateCCW = CheckState.Checked
         End Get
         Set(value As CheckState)
-            ' Only the CCW output is written and the CW output is left as it is. If CW is on, both
-            ' outputs end up on and DomeState stops changing.
+            ' Turning the CCW output on turns the CW output off first, so both are never on
+            ' together.
+            If value = CheckState.Checked Then setStateOutDigitalChannel(TOutRole.RotateCW, CheckState.Unchecked)
             setStateOutDigitalChannel(TOutRole.RotateCCW, value)
         End Set
     End Property
@@ -843,7 +844,8 @@ Public Class MiveViaCard_Simulator
             If (Out(TOutRole.RotateCW) = CheckState.Checked) And (Out(TOutRole.RotateCCW) = CheckState.Unchecked) Then DomeRotateCW = CheckState.Checked
         End Get
         Set(value As CheckState)
-            ' Only the CW output is written; the CCW output is left as it is.
+            ' Turning the CW output on turns the CCW output off first.
+            If value = CheckState.Checked Then setStateOutDigitalChannel(TOutRole.RotateCCW, CheckState.Unchecked)
             setStateOutDigitalChannel(TOutRole.RotateCW, value)
         End Set
     End Property
@@ -1472,19 +1474,18 @@ Public Class MiveViaCard_Simulator
             i = Math.Abs(Counter)
 
 
-            ' Folds an absolute count of one turn or more back toward zero by subtracting the
+            ' Folds an absolute count back toward zero by subtracting the
             ' nearest whole number of turns, so the result can be negative. With 1000 counts per
             ' turn, 1003 gives n = 1 and i = 3, 1998 gives n = 2 and i = -2, and 1700 gives n = 2
             ' and i = -300. Math.Round sends a half to the even number, so 1500 gives n = 2. A
             ' counts-per-turn setting of 0 makes the quotient NaN or infinite, and the conversion
             ' to Integer throws.
             Dim n As Integer = Math.Abs(Math.Round(i / My.Settings.Def_DomeAzCounterFor360, 0))
-            If i >= My.Settings.Def_DomeAzCounterFor360 Then i = i - n * My.Settings.Def_DomeAzCounterFor360
+            i = i - n * My.Settings.Def_DomeAzCounterFor360
 
             ' Home is flagged within 5 counts either side of a whole turn, as judged by
             ' MyDome.InRange. The negative bound matters because the fold above can leave i below
-            ' zero. Below one turn there is no fold, so a count of 998 out of 1000 reads as away
-            ' from home.
+            ' zero. A count of 998 out of 1000 folds to -2 and reads as at home.
             If MyDome.InRange(-5, 5, i) Then
                 Inp(TInpRole.AtHome) = CheckState.Checked
                 ' As above, this reads MyDome.Mode; in any other mode, reaching home only sets the
@@ -1685,8 +1686,8 @@ Public Class MiveViaCard_Simulator
 
     ''' <summary>
     ''' The getter turns on the settings flag for each set bit of the stored mask; clear bits leave
-    ''' their flag unchanged. The value returned is result, which is never assigned, so it is 0. The
-    ''' setter ignores its value and rebuilds the mask from settings.
+    ''' their flag unchanged. It returns the mask. The setter ignores its value and rebuilds the
+    ''' mask from settings.
     ''' </summary>
     Public Property Shutter_AutoClose_Events() As Integer
         Get
@@ -1707,6 +1708,7 @@ Public Class MiveViaCard_Simulator
             If getBit(m_n, 5) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_FreeInput_Sensor_Enable = True
             If getBit(m_n, 6) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Low_Dome_Battery_Treshold_Enable = True
 
+            result = CInt(m_n)
             Return result
         End Get
         Set(ByVal value As Integer)
@@ -2017,11 +2019,12 @@ Public Class MiveViaCard_Simulator
     Public ReadOnly Property GetPowerStatus As PowerStatus
         Get
 
-            ' Once the count reaches the maximum it is no longer updated here, so a later failure
-            ' is reported as PowerFail on its first poll.
+            ' Once the count reaches the maximum it stops rising; a poll without a failure resets
+            ' it to 0.
             If m_Pover_Status_Counter < m_Power_Status_Counter_Max Then
                 If m_Power_Status = PowerStatus.PowerFail Then m_Pover_Status_Counter = m_Pover_Status_Counter + 1 Else m_Pover_Status_Counter = 0
             End If
+            If m_Power_Status <> PowerStatus.PowerFail Then m_Pover_Status_Counter = 0
 
             If (m_Pover_Status_Counter >= m_Power_Status_Counter_Max) And (m_Power_Status = PowerStatus.PowerFail) Then
                 m_Power_Status = PowerStatus.PowerFail
