@@ -868,9 +868,9 @@ L2:
         Set(ByVal value As CheckState)
             ' Both tests read the Out cache, so which relay is cleared depends on the last
             ' CardState_Current poll. Each direction runs on the other role's channel (see the
-            ' setters above), and that channel is cleared.
+            ' setters above), and that channel is cleared; CCW has both on, so both are cleared.
             If CInt(Me.DomeRotateCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
-            If CInt(Me.DomeRotateCCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
+            If CInt(Me.DomeRotateCCW) <> 0 Then CardClearDigitalChannel(CardIo.TOutRole.RotateCW) : CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
         End Set
     End Property
     Public Sub DomeRotate(ByVal direction As CardIo.TDomeState, ByVal DeltaAzCounter As Int64)
@@ -1044,7 +1044,7 @@ L2:
     Public ReadOnly Property Shutter_2_StateTxt() As String
         Get
             Shutter_2_StateTxt = "Shutter Error"
-            Select Case Shutter_1_State
+            Select Case m_Shutter_2_State
                 Case CardIo.TShutterState.ShutterIsOpen
                     Shutter_2_StateTxt = "Open"
                 Case CardIo.TShutterState.ShutterIsClose
@@ -1059,7 +1059,7 @@ L2:
                     Shutter_2_StateTxt = "Shutter Error"
             End Select
 
-            Shutter_2_StateTxt = Shutter_1_StateTxt
+            Return Shutter_2_StateTxt
 
         End Get
     End Property
@@ -1412,6 +1412,7 @@ L2:
             If getBit(x, 4) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_PCLink_Sensor_Enable = True
             If getBit(x, 5) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_FreeInput_Sensor_Enable = True
             If getBit(x, 6) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Low_Dome_Battery_Treshold_Enable = True
+            Return CInt(x)
         End Get
         Set(ByVal Value As Integer)
 
