@@ -788,11 +788,12 @@ Public Class MiveViaCard_v11
             ' The assigned value is ignored. Any assignment clears whichever direction the getters
             ' report as active.
             ' Each direction runs on the other role's channel (see the setters above), and that
-            ' channel is cleared.
+            ' channel is cleared; CCW has both on, so both are cleared.
             If DomeRotateCW Then
                 CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
             End If
             If DomeRotateCCW Then
+                CardClearDigitalChannel(CardIo.TOutRole.RotateCCW)
                 CardClearDigitalChannel(CardIo.TOutRole.RotateCW)
             End If
         End Set
@@ -960,7 +961,7 @@ Public Class MiveViaCard_v11
     Public ReadOnly Property Shutter_2_StateTxt() As String
         Get
             Shutter_2_StateTxt = "Shutter Error"
-            Select Case Shutter_1_State
+            Select Case Shutter_2_State
                 Case CardIo.TShutterState.ShutterIsOpen : Shutter_2_StateTxt = "Open"
                 Case CardIo.TShutterState.ShutterIsClose : Shutter_2_StateTxt = "Close"
                 Case CardIo.TShutterState.ShutterStop : Shutter_2_StateTxt = "Stopped"
@@ -968,7 +969,6 @@ Public Class MiveViaCard_v11
                 Case CardIo.TShutterState.ShutterIsOpening : Shutter_2_StateTxt = "Opening Now"
                 Case CardIo.TShutterState.ShutterUnknown : Shutter_2_StateTxt = "Shutter Error"
             End Select
-            Shutter_2_StateTxt = Me.Shutter_1_StateTxt
             Return Shutter_2_StateTxt
         End Get
     End Property
@@ -1296,7 +1296,7 @@ Public Class MiveViaCard_v11
     ''' <summary>
     ''' Bit layout: 1 rain, 2 cloud, 4 no power, 8 low shutter battery, 16 PC link, 32 free input,
     ''' 64 low dome battery. Example: rain plus PC link gives 17. The getter only switches settings
-    ''' on for bits present, never off, and returns 0.
+    ''' on for bits present, never off, and returns the stored mask.
     ''' </summary>
     Public Property Shutter_AutoClose_Events() As Integer
         Get
@@ -1309,6 +1309,7 @@ Public Class MiveViaCard_v11
             If getBit(temp, 4) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_PCLink_Sensor_Enable = True
             If getBit(temp, 5) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_FreeInput_Sensor_Enable = True
             If getBit(temp, 6) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Low_Dome_Battery_Treshold_Enable = True
+            Return CInt(temp)
         End Get
         Set(ByVal value As Integer)
             ' The assigned value is not used. The mask is rebuilt from the current settings.
