@@ -997,7 +997,7 @@ L2:
 
             txt = "Shutter Error"
 
-            Select Case Shutter_1_State
+            Select Case Shutter_2_State
                 Case CardIo.TShutterState.ShutterIsOpen
                     txt = "Open"
                 Case CardIo.TShutterState.ShutterIsClose
@@ -1012,7 +1012,7 @@ L2:
                     txt = "Shutter Error"
             End Select
 
-            Return Shutter_1_StateTxt
+            Return txt
         End Get
     End Property
 
@@ -1400,8 +1400,8 @@ L2:
             Dim currCounter As Long
             currCounter = m_AutoClose_Events
 
-            ' The getter only turns settings on for set bits and never turns any off. It has no
-            ' Return, so it always yields 0.
+            ' The getter only turns settings on for set bits and never turns any off. It then
+            ' returns the stored mask.
             If getBit(currCounter, 0) = CheckState.Checked Then
 
                 My.Settings.Def_CloseShutter_Automatically_Card_Rain_Sensor_Enable = True
@@ -1438,6 +1438,7 @@ L2:
                 My.Settings.Def_CloseShutter_Automatically_Low_Dome_Battery_Treshold_Enable = True
             End If
 
+            Return CInt(m_AutoClose_Events)
         End Get
         Set(ByVal Value As Integer)
             ' The assigned Value is ignored; the mask is rebuilt from the current settings.
