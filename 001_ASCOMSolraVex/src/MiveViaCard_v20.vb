@@ -1235,6 +1235,7 @@ Public Class MiveViaCard_v20
             ' On a read error the last stored value is returned after a 100 pause.
             Dim tmp As Long = Card.ReadCounterExt(CardHandler, myDome.CardError.ErrorNum)
             If myDome.CardError.ErrorNum = 0 Then
+                m_CardRotateCounter = tmp
                 CardRotateCounter_Read = tmp
             Else
                 CardRotateCounter_Read = m_CardRotateCounter
