@@ -290,6 +290,7 @@ Public Class MiveViaCard_v201
         ' Closing is skipped while the last error is 20.
         If CardCounts > 0 And myDome.CardError.ErrorNum <> 20 Then
             Card.CloseDevice(myDome.CardError.ErrorNum)
+            CardCounts = 0
         End If
     End Sub
 
