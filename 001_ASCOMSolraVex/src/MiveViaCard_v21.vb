@@ -246,6 +246,7 @@ Public Class MiveViaCard_v21
     Public Sub CardClose()
         If (CardCounts > 0) And (myDome.CardError.ErrorNum <> 20) Then
             Card.CloseDevice(myDome.CardError.ErrorNum)
+            CardCounts = 0
         End If
     End Sub
 
@@ -1508,6 +1509,7 @@ Public Class MiveViaCard_v21
             If getBit(bitvalue, 4) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_PCLink_Sensor_Enable = True
             If getBit(bitvalue, 5) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_FreeInput_Sensor_Enable = True
             If getBit(bitvalue, 6) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Low_Dome_Battery_Treshold_Enable = True
+            events = bitvalue
             Return events
         End Get
         Set(value As Integer)
