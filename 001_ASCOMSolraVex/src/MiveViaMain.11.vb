@@ -70,8 +70,9 @@ Partial Public Class MiveViaMain
                 DomeAction_List_Add_Command(TAction.Dome_GoToParkPosition, CStr(GoToAz), CStr(0), "")
             Case Else
                 ' The string is converted to Double implicitly, using the current culture. If that
-                ' throws, GoToAz stays 0 and the two lines below still run.
+                ' throws, nothing is queued.
                 GoToAz = DomeGoToAzTxt
+                If Err.Number <> 0 Then Exit Sub
                 myDome.mode = TAction.Dome_GoToAzPosition
                 DomeAction_List_Add_Command(TAction.Dome_GoToAzPosition, CStr(GoToAz), CStr(0), "")
         End Select
@@ -467,13 +468,13 @@ Partial Public Class MiveViaMain
 
             End If
 
-        End If
+            ' The button text names the action the next click will take.
+            If myDome.card.OnOffAllState = CheckState.Checked Then
+                ButtonOnOff_All.Text = "OFF All"
+            Else
+                ButtonOnOff_All.Text = "ON All"
+            End If
 
-        ' The button text names the action the next click will take.
-        If myDome.card.OnOffAllState = CheckState.Checked Then
-            ButtonOnOff_All.Text = "OFF All"
-        Else
-            ButtonOnOff_All.Text = "ON All"
         End If
 
     End Sub
@@ -486,6 +487,8 @@ Partial Public Class MiveViaMain
 
 
         onOffAllRelays_SetLabel()
+
+        If myDome.card Is Nothing Then Exit Sub
 
         If myDome.card.OnOffAllState = CheckState.Checked Then
             myDome.card.OnOffAllState = CheckState.Unchecked
