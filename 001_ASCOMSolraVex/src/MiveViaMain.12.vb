@@ -113,9 +113,9 @@ Partial Public Class MiveViaMain
         Try
 
             If My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim <> "" Then
-                ' Both slash forms count as a URL. Any other value is treated as a file path and
-                ' copied.
-                If My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim.StartsWith("http:\\") Or My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim.StartsWith("http://") Then
+                ' Both slash forms of http and https count as a URL, in any letter case. Any other
+                ' value is treated as a file path and copied.
+                If My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim.StartsWith("http:\\", System.StringComparison.OrdinalIgnoreCase) Or My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim.StartsWith("http://", System.StringComparison.OrdinalIgnoreCase) Or My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim.StartsWith("https:\\", System.StringComparison.OrdinalIgnoreCase) Or My.Settings.Def_Weather_AllSky_Camera_Ip_Address.Trim.StartsWith("https://", System.StringComparison.OrdinalIgnoreCase) Then
                     My.Computer.Network.DownloadFile(My.Settings.Def_Weather_AllSky_Camera_Ip_Address, LocalImageFile)
                     PictureBox_CurrentSkyImage.Image = Image.FromFile(LocalImageFile)
                 Else
