@@ -106,7 +106,7 @@ Partial Public Class MiveViaMain
 
 
         Catch ex As Exception
-
+            myDome.log.FreeLogAdd(myDome.log.GetLogFileName("c:\MiveVia\FtpCommands.txt", "FtpCommands.txt"), Now & ";ERROR;" & ex.Message & vbCrLf)
         End Try
 
     End Sub
