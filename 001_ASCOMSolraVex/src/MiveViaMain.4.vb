@@ -176,7 +176,6 @@ Partial Public Class MiveViaMain
         ' fetch the picture again instead of using a cached copy.
         HTML_Page_Text = HTML_Page_Text.Replace("Dome_Radar_Img.jpg", "Dome_Radar_Img.jpg?" & Now)
         HTML_Page_Text = HTML_Page_Text.Replace("Sky_Condition_Img.jpg", "Sky_Condition_Img.jpg?" & Now)
-        HTML_Page_Text = HTML_Page_Text.Replace("Sky_Condition_Img.jpg", "Sky_Condition_Img.jpg?" & Now)
 
         ' Turns off error skipping before the filled page is returned.
         On Error GoTo 0
