@@ -353,11 +353,11 @@ Partial Public Class MiveViaMain
                         Global_Telescope_Park_Off()
                         Global_Telescope_Wait_For_UnPark()
                     Case Telescope_Cmd.GoToAltAz
-                        Global_Telescope_GoTo_AltAz(Global_Telescope_GoTo_Alt, Global_Telescope_GoTo_Az, My.Settings.Def_Telescope_Sync_Slave)
+                        Global_Telescope_GoTo_AltAz(Telescope_GoTo_Alt, Telescope_GoTo_Az, My.Settings.Def_Telescope_Sync_Slave)
                         Global_Telescope_Wait_For_Start_Slewing()
                         Global_Telescope_Wait_For_Stop_Slewing()
                     Case Telescope_Cmd.GoToRaDec
-                        Global_Telescope_GoTo_RaDec(Global_Telescope_GoTo_Ra, Global_Telescope_GoTo_Dec, My.Settings.Def_Telescope_Sync_Slave)
+                        Global_Telescope_GoTo_RaDec(Telescope_GoTo_RA, Telescope_GoTo_DEC, My.Settings.Def_Telescope_Sync_Slave)
                         Global_Telescope_Wait_For_Start_Slewing()
                         Global_Telescope_Wait_For_Stop_Slewing()
                     Case Telescope_Cmd.Wait_For_Connect
