@@ -291,7 +291,6 @@ Partial Class MiveViaMain
         ' over from an earlier call.
         myDome.DomeActionOld = myDome.DomeAction
         myDome.Mode = TAction.DomeDoNothing
-        myDome.DomeAction = TAction.DomeDoNothing
 
         'Check limits of DomeAction
         If Not myDome.card Is Nothing Then
@@ -421,6 +420,8 @@ Partial Class MiveViaMain
                 myDome.DriverError.ErrorNum = 0
             End If
         End If
+
+        myDome.DomeAction = TAction.DomeDoNothing
 
     End Sub
 
