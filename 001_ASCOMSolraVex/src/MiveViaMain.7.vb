@@ -108,9 +108,10 @@ Partial Public Class MiveViaMain
                 If Abs(val) < My.Settings.Def_RotateMinDelta Then
                     myDome.DriverError.ErrorNum = 1000  ' Info_Dome_Rotate_To_Slow
                     myDome.log.AddToLog(CardIo.TAction.Info_Dome_Rotate_To_Slow, myDome.DomeAzCounter, myDome.DriverError.ErrorNum & " Dome Rotate To Slow")
+                    myDome.CounterMoveStart = CInt(Temp_domeAzCounter)
                 Else
-                    ' The reference moves forward only when the dome is fast enough. After a slow
-                    ' window the next one still measures from the old start. CInt throws an
+                    ' The reference moves forward after every window, slow or fast, so each
+                    ' window measures only its own movement. CInt throws an
                     ' OverflowException if the counter is outside the Integer range.
                     myDome.CounterMoveStart = CInt(Temp_domeAzCounter)
                 End If
@@ -449,7 +450,7 @@ Partial Public Class MiveViaMain
             '
             ' Display current Script Name
             '
-            If myDome.DomeAction_List.Count > 1 Then
+            If myDome.DomeAction_List.Count > 0 Then
                 CurrentScriptName.Text = myDome.DomeAction_List(0).ScriptInfo
             Else
                 CurrentScriptName.Text = ""
