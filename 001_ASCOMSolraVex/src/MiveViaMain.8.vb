@@ -412,8 +412,6 @@ Private  Sub MiveVia_Main_Load(sender As Object, e As System.EventArgs) Handles 
         ' This runs after RemoveBadValues, so if the newest reading was dropped, the previous one
         ' is used. An empty list counts as 0.
         List_DeltaT.Add(date_, GetLastPoint_Y(List_TemperatureInDome) - GetLastPoint_Y(List_TemperatureOutSideDome))
-        List_DeltaT.Add(date_, GetTemperatureFromThrmometerByName(My.Settings.Def_Thermometers_Name_1) - _
-                               GetTemperatureFromThrmometerByName(My.Settings.Def_Thermometers_Name_2))
 
         ListCut(List_DeltaT)
 
