@@ -57,6 +57,7 @@ Public Class MyLog
     Function AddToLog(ByVal DomeAction As TAction, ByVal DomeAzCounter As Long, ByVal LogEntry As String) As Byte
         Dim LogFileName As String = My.Settings.Def_Log_FileName
         Dim ReturnValue As Byte
+        Dim WriteFailed As Boolean = False
         SyncLock AddToLog_Lock
             ' In a custom format string, "/" is replaced by the current culture's date
             ' separator, so the output may not contain slashes.
@@ -101,9 +102,12 @@ Public Class MyLog
                     True)
                 End If
             Catch ex As Exception
-                MsgBox("There is the problem with write to log: " & vbCrLf & LogFileName)
+                WriteFailed = True
             End Try
         End SyncLock
+        If WriteFailed Then
+            MsgBox("There is the problem with write to log: " & vbCrLf & LogFileName)
+        End If
         Return ReturnValue
     End Function
 
