@@ -319,16 +319,18 @@ Public Module myDome
         Try
             Dim versionInformation As String
 
-            Dim myWebClient As New WebClient()
-            Dim reader As StreamReader = New StreamReader(myWebClient.OpenRead(http_version_Info))
+            Using myWebClient As New WebClient()
+                Using reader As StreamReader = New StreamReader(myWebClient.OpenRead(http_version_Info))
 
-            versionInformation = reader.ReadLine()
-            What_New = reader.ReadToEnd()
-            reader.Close()
+                    versionInformation = reader.ReadLine()
+                    What_New = reader.ReadToEnd()
+                    reader.Close()
+                End Using
+            End Using
 
             If Not versionInformation = "" Then
                 NewVersionFromWeb = versionInformation
-                If versionInformation > getVersionNumber() Then
+                If New Version(versionInformation) > New Version(getVersionNumber()) Then
                     CheckForNewDriverVersion = True
                 Else
                     CheckForNewDriverVersion = False
@@ -421,6 +423,7 @@ Public Module myDome
         Catch ex As Exception
             Dim mystr As String = "Error - Read Value: " & Name & " type: " & My.Settings.Item(Name).GetType.FullName & " value: " & CStr(value)
             MsgBox(mystr)
+            value = My.Settings.Item(Name)
         End Try
     End Sub
 
@@ -456,7 +459,7 @@ Public Module myDome
 
     Public Function GetDomeRotateAngle(ByVal RotateCounter As Integer) As Double
         Dim HomePosition As Integer = CInt(My.Settings.Def_DomeHomePosition)
-        GetDomeRotateAngle = 0 - HomePosition - 360 + My.Settings.Def_DomeHomePosition + 360 / My.Settings.Def_DomeAzCounterFor360 * (My.Settings.Def_DomeAzCounterFor360 - DomeRotateCounter)
+        GetDomeRotateAngle = 0 - HomePosition - 360 + My.Settings.Def_DomeHomePosition + 360 / My.Settings.Def_DomeAzCounterFor360 * (My.Settings.Def_DomeAzCounterFor360 - RotateCounter)
     End Function
 
     Public Function Mod360(ByVal az) As Double
@@ -515,6 +518,7 @@ Public Module myDome
     End Function
 
     Public Function GetShutterStatus() As ShutterState
+        GetShutterStatus = ShutterState.shutterError
         Dim Shutter1Status As ShutterState = CType(-1, ShutterState)
         Dim Shutter2Status As ShutterState = CType(-1, ShutterState)
 
@@ -1382,6 +1386,7 @@ Public Module myDome
         Dim d As Int64 = EncoderPos1 - EncoderPos2
 
         Dim x As Int64 = Math.Abs(d)
+        x = Math.Min(x, Math.Abs(CLng(My.Settings.Def_DomeAzCounterFor360) - x))
 
         If x <= precision Then
             AngleIsEqual = True
@@ -1747,7 +1752,7 @@ Public Module myDome
 
     Private Function Atn2(ByVal num As Double, ByVal denom As Double) As Double
         If denom = 0 Then
-            Atn2 = pi / 2 + Math.Sign(num)
+            Atn2 = pi / 2 * Math.Sign(num)
         Else
             If denom > 0 Then
                 ' For a positive denominator the plain arctangent applies. A negative one is moved
