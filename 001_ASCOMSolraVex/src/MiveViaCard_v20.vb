@@ -1164,7 +1164,6 @@ Public Class MiveViaCard_v20
     '
     Property Shutter_AutoClose_Events() As Integer
         Get
-            ' The getter assigns no result.
             Dim tmp As Byte
             tmp = Card.GetAutoCloseEvents(CardHandler, myDome.CardError.ErrorNum)
             ' Each set bit forces its setting to True, while a clear bit leaves the setting
@@ -1177,6 +1176,7 @@ Public Class MiveViaCard_v20
             If getBit(tmp, 4) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_PCLink_Sensor_Enable = True
             If getBit(tmp, 5) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Card_FreeInput_Sensor_Enable = True
             If getBit(tmp, 6) = CheckState.Checked Then My.Settings.Def_CloseShutter_Automatically_Low_Dome_Battery_Treshold_Enable = True
+            Return tmp
         End Get
 
         Set(ByVal Value As Integer)
