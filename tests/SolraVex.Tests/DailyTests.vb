@@ -94,13 +94,18 @@ Public Class DailyTests
     End Function
 
     <Fact>
-    Public Sub Daily_start_at_its_time_runs_Daily_Start()
+    Public Sub Daily_start_at_its_time_runs_Daily_Start_and_a_finish_before_it_waits_for_the_next_morning()
         Dim s = MySettings.Default
         Script("Daily_Start", "Light")
+        Script("Daily_Finish", "Fan")
         s.Def_Daily_Start_On_Time = True : s.Def_Daily_Start_On_Time_Offset = Format(Now, "HH:mm")
+        ' An overnight session: the finish time of day lies before the start.
+        s.Def_Daily_Finish_On_Time = True : s.Def_Daily_Finish_On_Time_Offset = "00:00"
         s.Def_Daily_Activate_Daily_Scripts = True
         WaitFor(Function() myDome.card.LightOnOff = CheckState.Checked, 20)
         Assert.True(s.Def_Daily_Start_Script_Was_Rised)
+        Threading.Thread.Sleep(3000)
+        Assert.False(s.Def_Daily_Finish_Script_Was_Rised)
     End Sub
 
     <Fact>

@@ -113,6 +113,13 @@ Public Class MainWindowTests
                     Shown = Ui(Function() Main.LabelCurrentDomePosition.Text)
                     Return Shown.StartsWith("90")
                 End Function, 10)
+        ' Text that is no azimuth moves nothing.
+        Ui(Sub()
+               Main.CurrentDomeGoToPosition.Text = "abc"
+               Main.ButtonGoTo.PerformClick()
+           End Sub)
+        Threading.Thread.Sleep(3000)
+        Assert.InRange(myDome.DomeAz, 89, 91)
     End Sub
 
     <Fact>
