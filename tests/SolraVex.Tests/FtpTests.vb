@@ -110,10 +110,18 @@ Public Class FtpTests
     End Sub
 
     <Fact>
-    Public Sub The_dome_status_file_is_uploaded()
+    Public Sub The_dome_status_file_is_uploaded_and_a_failed_upload_keeps_the_last_one()
         MySettings.Default.Def_Ftp_Server_Enable_Current_Dome_Status = True
         Dim Path = Uploaded(MySettings.Default.Def_Ftp_Server_Current_Dome_Status_FileName, "Upload Dome Status | ")
         Assert.Contains("; DomeAz:" & Format(myDome.DomeAz, "000.00") & "; ", File.ReadAllText(Path))
+        ' A folder where the upload's temporary file goes makes the upload fail.
+        IO.Directory.CreateDirectory(IO.Path.Combine(ServerDir, "_Temp_" & IO.Path.GetFileName(Path)))
+        SyncLock Steps
+            Steps.Clear()
+        End SyncLock
+        WaitFor(Function() Shown("Upload Dome Status | "), 60)
+        Threading.Thread.Sleep(3000)
+        Assert.True(File.Exists(Path))
     End Sub
 
     <Fact>
