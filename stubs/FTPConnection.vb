@@ -1,4 +1,4 @@
-' Stand-in for edtFTPnet's EnterpriseDT.Net.Ftp.FTPConnection: the FTP client Dome_TopLevel_Command.5.vb uses, doing
+' Stand-in for edtFTPnet's EnterpriseDT.Net.Ftp.FTPConnection: the FTP client Dome_TopLevel_Command.RelaysFtp.vb uses, doing
 ' real transfers through the framework's FtpWebRequest (port 21, passive mode).
 Imports System.Net
 
