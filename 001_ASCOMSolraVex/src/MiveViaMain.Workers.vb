@@ -280,7 +280,7 @@ Partial Public Class MiveViaMain
                     _Read_Card_State()
                     _lock = False
                     Pause_Soft(My.Settings.Def_Card_Read_Loop_Time_in_Miliseconds)
-                    If Not card Is Nothing Then Dim A = card.Multimeter_LinkStrength_Read
+                    If Not card Is Nothing Then Dim LinkStrength = card.Multimeter_LinkStrength_Read
                     Progress += 1
                     If Progress > 999 Then Progress = 0
                     BackGround_Dome_State.ReportProgress(Progress)
