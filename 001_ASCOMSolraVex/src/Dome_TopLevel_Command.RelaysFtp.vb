@@ -351,22 +351,22 @@ Partial Module Dome_TopLevel_Command
           ftpConn.Connect()
           Try
 
-          Dim LocalFile As String = My.Settings.Def_Ftp_Server_Command_FileName
-          If My.Computer.FileSystem.FileExists(LocalFile) Then
-            My.Computer.FileSystem.DeleteFile(LocalFile)
-          End If
-          Dim ReadTxt As String
+            Dim LocalFile As String = My.Settings.Def_Ftp_Server_Command_FileName
+            If My.Computer.FileSystem.FileExists(LocalFile) Then
+              My.Computer.FileSystem.DeleteFile(LocalFile)
+            End If
+            Dim ReadTxt As String
 
-          ' The local copy goes to the file named in settings, which is overwritten and removed on
-          ' each call.
-          ftpConn.DownloadFile(LocalFile, serverUri.LocalPath)
-          ReadTxt = My.Computer.FileSystem.ReadAllText(LocalFile, System.Text.Encoding.ASCII)
-          If My.Computer.FileSystem.FileExists(LocalFile) Then
-            My.Computer.FileSystem.DeleteFile(LocalFile)
-          End If
-          ' Reading consumes the file: once it is read, the server copy is deleted.
-          ftpConn.DeleteFile(serverUri.LocalPath)
-          StringFromFile = ReadTxt
+            ' The local copy goes to the file named in settings, which is overwritten and removed on
+            ' each call.
+            ftpConn.DownloadFile(LocalFile, serverUri.LocalPath)
+            ReadTxt = My.Computer.FileSystem.ReadAllText(LocalFile, System.Text.Encoding.ASCII)
+            If My.Computer.FileSystem.FileExists(LocalFile) Then
+              My.Computer.FileSystem.DeleteFile(LocalFile)
+            End If
+            ' Reading consumes the file: once it is read, the server copy is deleted.
+            ftpConn.DeleteFile(serverUri.LocalPath)
+            StringFromFile = ReadTxt
           Finally
             ftpConn.Close()
           End Try
