@@ -280,7 +280,7 @@ Partial Public Class MiveViaMain
                     _Read_Card_State()
                     _lock = False
                     Pause_Soft(My.Settings.Def_Card_Read_Loop_Time_in_Miliseconds)
-                    If Not card Is Nothing Then Dim A = card.Multimeter_LinkStrength_Read
+                    If Not card Is Nothing Then Dim LinkStrength = card.Multimeter_LinkStrength_Read
                     Progress += 1
                     If Progress > 999 Then Progress = 0
                     BackGround_Dome_State.ReportProgress(Progress)
@@ -353,11 +353,11 @@ Partial Public Class MiveViaMain
                         Global_Telescope_Park_Off()
                         Global_Telescope_Wait_For_UnPark()
                     Case Telescope_Cmd.GoToAltAz
-                        Global_Telescope_GoTo_AltAz(Global_Telescope_GoTo_Alt, Global_Telescope_GoTo_Az, My.Settings.Def_Telescope_Sync_Slave)
+                        Global_Telescope_GoTo_AltAz(Telescope_GoTo_Alt, Telescope_GoTo_Az, My.Settings.Def_Telescope_Sync_Slave)
                         Global_Telescope_Wait_For_Start_Slewing()
                         Global_Telescope_Wait_For_Stop_Slewing()
                     Case Telescope_Cmd.GoToRaDec
-                        Global_Telescope_GoTo_RaDec(Global_Telescope_GoTo_Ra, Global_Telescope_GoTo_Dec, My.Settings.Def_Telescope_Sync_Slave)
+                        Global_Telescope_GoTo_RaDec(Telescope_GoTo_RA, Telescope_GoTo_DEC, My.Settings.Def_Telescope_Sync_Slave)
                         Global_Telescope_Wait_For_Start_Slewing()
                         Global_Telescope_Wait_For_Stop_Slewing()
                     Case Telescope_Cmd.Wait_For_Connect
