@@ -54,8 +54,8 @@ Public Class LogTests
 
     <Fact>
     Public Sub The_logs_hold_the_start_and_each_command()
-        Dim Started As Date = Process.GetCurrentProcess().StartTime
-        Dim Dummy = Main
+        ' A start of its own, so the test leans neither on the process start time nor on the log's history.
+        Dim Started As Date = ExitAndStartAgain()
         Assert.Contains(LinesSince(ProgramLog, Started, "yyyy/MM/dd HH:mm:ss"), Function(l) l.Contains("; Program Start ") And l.Contains("; -Driver Start- "))
         Assert.Contains(LinesSince(AscomLog, Started, "yyyy/MM/dd HH:mm:ss"), Function(l) l.EndsWith("| -Driver Start-| | "))
 
