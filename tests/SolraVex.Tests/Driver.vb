@@ -3,25 +3,6 @@ Imports System.Threading
 Imports ASCOM.SolraVex.My
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-<Assembly: TestCollectionOrderer("SolraVex.Tests.ByName", "SolraVex.Tests")>
-<Assembly: TestCaseOrderer("SolraVex.Tests.ByName", "SolraVex.Tests")>
-
-''' <summary>
-''' Runs the classes, and the tests of each, in the order of their names. xunit's own order follows a hash of
-''' the test assembly's path, so each clone ran them in another order, and each class leaves state for the next.
-''' </summary>
-Public Class ByName
-    Implements ITestCollectionOrderer, Xunit.Sdk.ITestCaseOrderer
-
-    Public Function OrderTestCollections(ByVal Collections As IEnumerable(Of Xunit.Abstractions.ITestCollection)) As IEnumerable(Of Xunit.Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
-        Return Collections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
-    End Function
-
-    Public Function OrderTestCases(Of TTestCase As Xunit.Abstractions.ITestCase)(ByVal Cases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements Xunit.Sdk.ITestCaseOrderer.OrderTestCases
-        Return Cases.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
-    End Function
-
-End Class
 
 ''' <summary>
 ''' Starts the driver once for all tests as Server.Main does: the main window runs on its own STA
