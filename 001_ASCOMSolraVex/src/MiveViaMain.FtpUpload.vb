@@ -225,7 +225,6 @@ Partial Public Class MiveViaMain
     Private DomeStateOld As Long = 0
 
     Private _DomeStateDisplay_Lock As New Object
-    Private DomeStateReported As Boolean = False
 
     Private _lock As Boolean = False
 

@@ -283,13 +283,7 @@ Partial Public Class MiveViaMain
                     If Not card Is Nothing Then Dim LinkStrength = card.Multimeter_LinkStrength_Read
                     Progress += 1
                     If Progress > 999 Then Progress = 0
-                    ' The next report waits until the window has shown the last one. The window's
-                    ' thread also handles reports inside its card waits, and reports that come faster
-                    ' than it draws them never let such a wait end.
-                    If Not DomeStateReported Then
-                        DomeStateReported = True
-                        BackGround_Dome_State.ReportProgress(Progress)
-                    End If
+                    BackGround_Dome_State.ReportProgress(Progress)
                 End If
             End While
         End If
@@ -298,11 +292,7 @@ Partial Public Class MiveViaMain
     Private Sub BackGround_Dome_State_ProgresChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackGround_Dome_State.ProgressChanged
         S_Label_Dome_Status_progress.Text = Format(e.ProgressPercentage, "S: #000") & "| "
         ' The dome display is refreshed here, on the UI thread, once per state read.
-        Try
-            If Not card Is Nothing Then _DomeStateDisplay()
-        Finally
-            DomeStateReported = False
-        End Try
+        If Not card Is Nothing Then _DomeStateDisplay()
     End Sub
 #Region "Background Other Task"
     Private Sub BackGround_Telescope_State_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackGround_Telescope_State.DoWork
