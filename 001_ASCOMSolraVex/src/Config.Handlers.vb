@@ -474,13 +474,15 @@ Partial Public Class Config
 
     Private Sub Button_Set_Site_Info_Into_Scope_Click(sender As Object, e As EventArgs) Handles Button_Set_Site_Info_Into_Scope.Click
         Try
+            'HERE SAVE SETTINGS TO SET CURRENT GUI VALUE
+            'TO SCOPE
+            ' Saved before the telescope object is made: the save can wait for the card, and the
+            ' window's refresh in that wait drops a telescope object that is not connected.
+            SaveSettings()
             If myDome.Global_Telescope Is Nothing Then
                 Global_Telescope_Init()
             End If
 
-            'HERE SAVE SETTINGS TO SET CURRENT GUI VALUE
-            'TO SCOPE
-            SaveSettings()
             myDome.Global_Telescope.Site_Lat_Long_Elevation(My.Settings.Def_Telescope_Type) = 0
             myDome.Global_Telescope = Nothing
         Catch ex As Exception
