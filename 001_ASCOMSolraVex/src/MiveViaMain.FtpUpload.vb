@@ -225,6 +225,8 @@ Partial Public Class MiveViaMain
     Private DomeStateOld As Long = 0
 
     Private _DomeStateDisplay_Lock As New Object
+    Private DomeStateShown As Boolean = True
+    Private DomeStateReportedAt As Date
 
     Private _lock As Boolean = False
 

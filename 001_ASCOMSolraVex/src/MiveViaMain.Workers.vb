@@ -283,7 +283,15 @@ Partial Public Class MiveViaMain
                     If Not card Is Nothing Then Dim LinkStrength = card.Multimeter_LinkStrength_Read
                     Progress += 1
                     If Progress > 999 Then Progress = 0
-                    BackGround_Dome_State.ReportProgress(Progress)
+                    ' The next report waits until the window has shown the last one: a card wait on the
+                    ' window's thread handles the reports in its DoEvents, and reports coming faster
+                    ' than they are drawn kept that wait from ending. After half a second it goes
+                    ' anyway, as a display that waits (a safety close) needs the reports meanwhile.
+                    If DomeStateShown Or Now.Subtract(DomeStateReportedAt).TotalMilliseconds > 500 Then
+                        DomeStateShown = False
+                        DomeStateReportedAt = Now
+                        BackGround_Dome_State.ReportProgress(Progress)
+                    End If
                 End If
             End While
         End If
@@ -292,7 +300,11 @@ Partial Public Class MiveViaMain
     Private Sub BackGround_Dome_State_ProgresChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackGround_Dome_State.ProgressChanged
         S_Label_Dome_Status_progress.Text = Format(e.ProgressPercentage, "S: #000") & "| "
         ' The dome display is refreshed here, on the UI thread, once per state read.
-        If Not card Is Nothing Then _DomeStateDisplay()
+        Try
+            If Not card Is Nothing Then _DomeStateDisplay()
+        Finally
+            DomeStateShown = True
+        End Try
     End Sub
 #Region "Background Other Task"
     Private Sub BackGround_Telescope_State_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackGround_Telescope_State.DoWork
