@@ -15,6 +15,8 @@ Public Class ConfigTests
     Public Sub New()
         Dim Started As MiveViaMain = Main
         Saved = KeepSettings()
+        ' Save Settings refuses a derotate limit that the cable is wound past, as a class before may leave it.
+        Unwind()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -512,15 +514,20 @@ Public Class ConfigTests
         Return CType(GetType(FileDialog).GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(Dialog), T)
     End Function
 
+    ''' <summary>A dome wound more than a quarter turn is derotated.</summary>
+    Private Shared Sub Unwind()
+        If Math.Abs(myDome.DomeRotateCounter) > MySettings.Default.Def_DomeAzCounterFor360 / 4 Then
+            Ui(Sub() Main.ButtonDerotate.PerformClick())
+            WaitFor(Function() Idle(), 90)
+        End If
+    End Sub
+
     ''' <summary>
     ''' GoTo on the main window, waiting until the dome stands at the azimuth; a dome wound more than
     ''' a quarter turn is derotated first, so the card's derotate limit never turns it away.
     ''' </summary>
     Private Shared Sub GoToAz(ByVal Az As Double)
-        If Math.Abs(myDome.DomeRotateCounter) > MySettings.Default.Def_DomeAzCounterFor360 / 4 Then
-            Ui(Sub() Main.ButtonDerotate.PerformClick())
-            WaitFor(Function() Idle(), 90)
-        End If
+        Unwind()
         Ui(Sub()
                Main.CurrentDomeGoToPosition.Text = CStr(Math.Round(Az))
                Main.ButtonGoTo.PerformClick()
