@@ -522,6 +522,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Exit_closes_the_window_and_the_next_start_comes_back_with_the_saved_counters()
         StandAt(75)
+        ' Where it stopped, within the GoTo's precision of 75.
+        Dim Degrees As String = CStr(Math.Floor(myDome.DomeAz)) & ":"
         Dim AzCounter As Long = myDome.DomeAzCounter
         Dim RotateCounter As Long = myDome.DomeRotateCounter
         Dim Log As String = MyLog.m_LogFilename_Program
@@ -529,7 +531,7 @@ Public Class MainWindowTests
         Assert.Contains("-Driver End-", File.ReadAllText(Log))
         Assert.Equal(AzCounter, myDome.DomeAzCounter)
         Assert.Equal(RotateCounter, myDome.DomeRotateCounter)
-        WaitFor(Function() Shown(Function() Main.LabelCurrentDomePosition.Text).StartsWith("75"), 10)
+        WaitFor(Function() Shown(Function() Main.LabelCurrentDomePosition.Text).StartsWith(Degrees), 10)
     End Sub
 
 #End Region
