@@ -3,6 +3,19 @@ Imports System.Threading
 Imports ASCOM.SolraVex.My
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("SolraVex.Tests.ClassNameOrder", "SolraVex.Tests")>
+
+''' <summary>
+''' Runs the test classes by name: each leaves the driver's state for the next, and xunit's own order
+''' changes from run to run.
+''' </summary>
+Public Class ClassNameOrder
+    Implements ITestCollectionOrderer
+
+    Public Function OrderTestCollections(ByVal Collections As IEnumerable(Of Abstractions.ITestCollection)) As IEnumerable(Of Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return Collections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+    End Function
+End Class
 
 ''' <summary>
 ''' Starts the driver once for all tests as Server.Main does: the main window runs on its own STA
