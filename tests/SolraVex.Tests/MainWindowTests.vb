@@ -522,8 +522,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Exit_closes_the_window_and_the_next_start_comes_back_with_the_saved_counters()
         StandAt(75)
-        ' Where it stopped, within the GoTo's precision of 75.
-        Dim Degrees As String = CStr(Math.Floor(myDome.DomeAz)) & ":"
+        ' The degrees where it stopped, within the GoTo's precision of 75, as the window writes them.
+        Dim Degrees As String = Astro32.FmtSexa(myDome.DomeAz, False).Split(":"c)(0) & ":"
         Dim AzCounter As Long = myDome.DomeAzCounter
         Dim RotateCounter As Long = myDome.DomeRotateCounter
         Dim Log As String = MyLog.m_LogFilename_Program
