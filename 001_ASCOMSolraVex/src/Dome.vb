@@ -585,19 +585,17 @@ Public Class Dome
 
 #Region "Methods"
     Public Function Action(ByVal ActionName As String, ByVal ActionParameters As String) As String Implements DeviceInterface.IDomeV2.Action
-        ' Only ActionName is parsed, so parameters must follow the name inside it, separated
-        ' by spaces. ActionParameters is ignored and the processor result is discarded, so ""
-        ' is always returned. Names are not checked against SupportedActions, and exceptions
-        ' pass through unwrapped.
-        ASCOM_Command_Procesor(ActionName)
-        Return ""
+        ' The parameters may follow the name inside ActionName, separated by spaces, or come in
+        ' ActionParameters. The processor's answer is returned. Names are not checked against
+        ' SupportedActions, and exceptions pass through unwrapped.
+        Return ASCOM_Command_Procesor(ActionName & " " & ActionParameters)
     End Function
 
     Public Sub Dispose() Implements DeviceInterface.IDomeV2.Dispose
 
         ' The main form is shared through myDome, so this closes it for every client.
         ' Afterwards, methods that check for the form do nothing.
-        myDome.MiveViaMainForm.Close()
+        If myDome.MiveViaMainForm Is Nothing = False Then myDome.MiveViaMainForm.Close()
         myDome.MiveViaMainForm = Nothing
 
 
@@ -647,7 +645,7 @@ Public Class Dome
     Private Sub Wait_For_At_Park()
         Dim counter As Integer = 0
         ' Each pass reads AtPark through its getter, which writes an ASCOM log entry.
-        While AtPark OrElse counter > 5
+        While Not AtPark AndAlso counter <= 5
             Pause_Soft(1000)
             counter = counter + 1
             If myDome.DomeAction = TAction.DomeDoNothing Then
@@ -661,7 +659,7 @@ Public Class Dome
     Private Sub Wait_For_At_Home()
         Dim counter As Integer = 0
         ' Each pass reads AtHome through its getter, which writes an ASCOM log entry.
-        While AtHome OrElse counter > 5
+        While Not AtHome AndAlso counter <= 5
             Pause_Soft(1000)
             counter = counter + 1
             If myDome.DomeAction = TAction.DomeDoNothing Then

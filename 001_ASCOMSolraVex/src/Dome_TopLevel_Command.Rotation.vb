@@ -497,7 +497,7 @@ Partial Module Dome_TopLevel_Command
         Select Case myDome.card.CardType
             Case CardIo.TCardTypes.stMiveViaUSBCard_v21, CardIo.TCardTypes.stMiveViaUSBCard_v201
                 myDome.card.FullSystemCal()
-                If MsgBox("Do you want to save new DomeAz counter for 360 degree value: " & My.Settings.Def_DomeAzCounterFor360) Then
+                If MsgBox("Do you want to save new DomeAz counter for 360 degree value: " & My.Settings.Def_DomeAzCounterFor360, MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                     myDome.card.DomeAzCounterFor360 = My.Settings.Def_DomeAzCounterFor360
                     myDome.DomeProfile.WriteValue(myDome.csDriverID, "Def_DomeAzCounterFor360", My.Settings.Def_DomeAzCounterFor360)
                     My.Settings.Save()
@@ -617,11 +617,12 @@ Partial Module Dome_TopLevel_Command
                     Wait_For_Dome_Stop()
                     Pause_Soft(1000)
                     a = 0
-                    If myDome.Mode = CardIo.TAction.DomeStop Then Exit Sub
+                    If myDome.Mode = CardIo.TAction.DomeStop Then myDome.DomePositionComparePrecision = PreviousDomePositionComparePrecision : Exit Sub
                 End If
             End If
             ' Stopping through Mode = DomeStop leaves the loop before the table is saved.
             If myDome.Mode = CardIo.TAction.DomeStop Then
+                myDome.DomePositionComparePrecision = PreviousDomePositionComparePrecision
                 Exit Sub
             End If
 

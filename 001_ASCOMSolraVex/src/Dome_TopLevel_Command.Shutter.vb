@@ -220,10 +220,8 @@ Partial Module Dome_TopLevel_Command
         End Select
         '-----------------------------------------------------------
         FindHome_And_Wait_For_Shutter_Link()
-        ' A link timeout is cleared here, so ErrorNum reads 0 after this call and the close is
-        ' silently dropped.
+        ' A link timeout leaves error 5500 in ErrorNum, so the dropped close is shown.
         If myDome.DriverError.ErrorNum = 5500 Then
-            myDome.DriverError.ErrorNum = 0
             st_Ascom_Shutter_Close_InProgress = False
             Exit Sub
         End If
@@ -328,10 +326,8 @@ Partial Module Dome_TopLevel_Command
         End Select
         '-----------------------------------------------------------
         FindHome_And_Wait_For_Shutter_Link()
-        ' A link timeout is cleared here, so ErrorNum reads 0 after this call and the open is
-        ' silently dropped.
+        ' A link timeout leaves error 5500 in ErrorNum, so the dropped open is shown.
         If myDome.DriverError.ErrorNum = 5500 Then
-            myDome.DriverError.ErrorNum = 0
             st_Ascom_Shutter_Open_InProgress = False
             Exit Sub
         End If

@@ -1196,15 +1196,15 @@ Public Class MiveViaCard_v20
         End Set
     End Property
 
+    Dim m_Shutter_Power_OnlyAtHomePosition As Integer
     Property Shutter_Power_OnlyAtHomePosition()
         Get
-            Dim tmp As Integer = 0
-            Card.PowerOnlyAtHome(CardHandler, tmp, myDome.CardError.ErrorNum)
-            Shutter_Power_OnlyAtHomePosition = tmp
+            Shutter_Power_OnlyAtHomePosition = m_Shutter_Power_OnlyAtHomePosition
         End Get
 
         Set(ByVal Value)
             Dim tmp As Integer = IIf(Value, 1, 0)
+            m_Shutter_Power_OnlyAtHomePosition = tmp
             Card.PowerOnlyAtHome(CardHandler, tmp, myDome.CardError.ErrorNum)
         End Set
     End Property

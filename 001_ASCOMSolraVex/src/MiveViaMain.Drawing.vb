@@ -251,9 +251,9 @@ Partial Public Class MiveViaMain
                     Select Case myDome.card.DomeState
                         Case CardIo.TDomeState.DomeStop
                             g.DrawImage(My.Resources.dome_Stop_shutter_Close, 0, 0)
-                        Case CardIo.TDomeState.DomeRotateCW
-                            g.DrawImage(My.Resources.dome_CCW_shutter_Close, 0, 0)
                         Case CardIo.TDomeState.DomeRotateCCW
+                            g.DrawImage(My.Resources.dome_CCW_shutter_Close, 0, 0)
+                        Case CardIo.TDomeState.DomeRotateCW
                             g.DrawImage(My.Resources.dome_CW_shutter_Close, 0, 0)
                     End Select
                 Case CardIo.TShutterState.ShutterIsOpen

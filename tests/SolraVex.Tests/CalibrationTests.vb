@@ -73,6 +73,17 @@ Public Class CalibrationTests
     End Sub
 
     <Fact>
+    Public Sub A_stop_during_inertia_calibration_gives_back_the_position_precision()
+        Dim Precision As Integer = myDome.DomePositionComparePrecision
+        Dim D As New Dome
+        D.Action("Calibrate_Dome_Inertia", "")
+        WaitFor(Function() myDome.DomeAction = CardIo.TAction.Dome_Calibrate_Motor_Inertia, 120)
+        D.Action("Stop", "")
+        WaitFor(Function() Idle(), 120)
+        Assert.Equal(Precision, myDome.DomePositionComparePrecision)
+    End Sub
+
+    <Fact>
     Public Sub The_inertia_table_turns_a_wanted_travel_into_the_count_to_command()
         Dim Table As Long() = {0, 2, 5, 9}
         ' Short travels skip the table.

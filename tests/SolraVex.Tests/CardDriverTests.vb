@@ -163,6 +163,25 @@ Public Class CardDriverTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Full_system_calibration_on_a_3_51_card_saves_the_new_turn_only_when_the_user_agrees()
+        Dim Saved() As Object = Keep()
+        Dim Err As UInteger
+        Try
+            UseCard(TCardTypes.stMiveViaUSBCard_v21, "3.51", "3.52,3.6", {1, 2, 3, 4, 21})
+            Call New DCMlib_3_51.DCMClass_3_51().SetImpPerTurn(400, Err)
+            Call New Dome().Action("Calibrate_Dome_Az_Encoder", "")
+            Answer("Do you want start dome calibration?", "OK", 60)
+            Answer("Calibration Done", "OK", 120)
+            Answer("Do you want to save new DomeAz counter", "Cancel", 30)
+            WaitFor(Function() Idle(), 60)
+            Assert.Equal("360", myDome.DomeProfile.GetValue(myDome.csDriverID, "Def_DomeAzCounterFor360"))
+        Finally
+            MySettings.Default.Def_DomeAzCounterFor360 = 360
+            Restore(Saved)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Opens, then closes, one shutter from the main window; the test sets the card's end switches
     ''' as the shutter leaves them (once the driver has seen it leave: Started) and reaches them.

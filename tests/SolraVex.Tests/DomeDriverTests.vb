@@ -49,6 +49,17 @@ Public Class DomeDriverTests
     Public Sub A_client_opens_and_closes_the_shutter()
         D.OpenShutter()
         Assert.Equal(ShutterState.shutterOpen, D.ShutterStatus)
+        ' A shutter link that never reaches its minimum leaves the shutter open, and the driver keeps the error.
+        Dim Minimal As Integer = MySettings.Default.Def_Shutter_Link_Minimal_Value
+        MySettings.Default.Def_Shutter_Link_Minimal_Value = 101
+        Try
+            D.CloseShutter()
+            Assert.Equal(ShutterState.shutterOpen, D.ShutterStatus)
+            Assert.Equal(5500UI, myDome.DriverError.ErrorNum)
+        Finally
+            MySettings.Default.Def_Shutter_Link_Minimal_Value = Minimal
+            myDome.DriverError.ErrorNum = 0
+        End Try
         D.SlewToAltitude(45)
         D.CloseShutter()
         Assert.Equal(ShutterState.shutterClosed, D.ShutterStatus)
@@ -59,6 +70,7 @@ Public Class DomeDriverTests
         ' Relays and their states: every advertised _Get_State name answers 0 or 1.
         D.Action("Rel_Fan_On", "")
         WaitFor(Function() D.CommandString("Rel_Fan_Get_State") = "1", 10)
+        Assert.Equal("1", D.Action("Rel_Fan_Get_State", ""))
         D.Action("Rel_Fan_Off", "")
         WaitFor(Function() D.CommandString("Rel_Fan_Get_State") = "0", 10)
         For Each Name As String In D.SupportedActions.Cast(Of String).Where(Function(n) n.EndsWith("_Get_State") AndAlso n.StartsWith("Rel_"))
@@ -74,7 +86,7 @@ Public Class DomeDriverTests
         WaitFor(Function() Not D.Slewing, 10)
         D.CommandString("Weather_Protect 1")
         Assert.Equal(CheckState.Checked, myDome.card.WeatherProtect)
-        D.CommandString("Weather_Protect 0")
+        D.Action("Weather_Protect", "0")
         Assert.Equal(CheckState.Unchecked, myDome.card.WeatherProtect)
         D.CommandString("Wind_Sync 0")
         D.CommandString("Sky_Sync 0")
@@ -103,7 +115,7 @@ Public Class DomeDriverTests
         Assert.Throws(Of ArgumentOutOfRangeException)(Sub() D.SlewToAltitude(120))
         ' A mode switch without its 0/1/2: CommandString reports it, Action lets it through.
         Assert.Throws(Of ArgumentOutOfRangeException)(Sub() D.CommandString("Scope_Sync"))
-        Assert.Throws(Of InvalidCastException)(Sub() D.Action("Scope_Sync", "1"))
+        Assert.Throws(Of InvalidCastException)(Sub() D.Action("Scope_Sync", ""))
         Assert.Equal("", D.CommandString("No_Such_Command"))
     End Sub
 
