@@ -484,7 +484,7 @@ Partial Module Dome_TopLevel_Command
         LastPrec1 = myDome.DomePositionComparePrecision
         ' Precision 50 loosens position matching during calibration.
         myDome.DomePositionComparePrecision = 50
-        If Not MiveViaUSB_cardExists_Top(myDome.card) Then Exit Sub
+        If Not MiveViaUSB_cardExists_Top(myDome.card) Then myDome.DomePositionComparePrecision = LastPrec1 : Exit Sub
         Disable_Sync_Modes_Top()
         myDome.waitForHomeSensor = 0
         myDome.SaveStartMovePosition()
